@@ -1,0 +1,299 @@
+Imports JaldaRel.Database
+Imports JaldaRel.Helpers
+Imports JaldaRel.Log
+Imports JaldaRel.PstBackup.Data
+Imports JaldaRel.PstBackup.Data.Enums
+Imports JaldaRel.Stats
+Imports JaldaRel.SettingsProvider.Settings
+Imports JaldaRel.Utils
+Imports System.IO
+Imports JaldaRel.Database.FTMDDatabaseObjects.DatabaseModels
+Imports JaldaRel.FileSystem
+Imports JaldaRel.PstBackup.Data.CustomExceptions
+Imports JaldaRel.StoreProvider
+
+Namespace Synchronization
+    <System.Runtime.InteropServices.ComVisible(False)>
+    Public Class FTMainSync
+        Implements IDisposable
+
+#Region "Variables"
+
+        Private ReadOnly _syncCommon As FTSyncCommon
+        Private ReadOnly _outlookFoldersSync As FTOutlookFoldersSync
+        Private ReadOnly _productShortname As String
+        Private _settings As FTSettingsProvider
+        Private _syncStatus As FtSyncStatus = 0
+        Private _syncErrors As New FTSyncErrors
+        Private _savePassword As Boolean '-- password storing flag. Show password dialog only if True
+        Private _storeHelper As FTStoreAgent
+        Friend Shared _scheduledSync As Boolean
+        Private _syncInfoId As Int64
+        Private _syncStart As DateTime
+        Private _syncFinish As DateTime
+
+        ''' <summary>
+        ''' Represent status if password protected files should be skipped from synchronization
+        ''' </summary>
+        ''' <remarks>If <see cref="SkipPassworded">SkipPassworded</see> is True then password protected files will be skipped from synchrinization</remarks>
+        Private _skipPassworded As Boolean
+        Private _allFiltersOff As Boolean
+
+        Private WithEvents AppChange As FTApplySyncChanges = Nothing
+        Private WithEvents OutlookSync As FTOutlookSynchronization = Nothing
+
+#End Region
+
+        Public Sub New(ByVal productShortname As String, ByVal syncCommon As FTSyncCommon, ByVal settings As SettingsProvider.Settings.FTSettingsProvider)
+            _productShortname = productShortname
+            _settings = settings
+            _syncCommon = syncCommon
+            _outlookFoldersSync = New FTOutlookFoldersSync(_settings)
+        End Sub
+        Public Property AllFiltersOff() As Boolean
+            Get
+                Return _allFiltersOff
+            End Get
+            Set(ByVal value As Boolean)
+                _allFiltersOff = value
+            End Set
+        End Property
+
+#Region "Public methods"
+
+        ''' <summary>
+        ''' Returns False without checking the disk when CreateSubfolders is off. Otherwise the
+        ''' result depends on whether the folder exists after the attempt.
+        ''' </summary>
+        Private Function CreateDirs() As Boolean
+            If CBool(_settings(OstToPstSettings.CreateSubfolders.ToString).Value) Then
+
+                Dim dirHepperError As FileSystem.PathHelper.PathErrors
+
+                Try
+
+                    ' The folder is only created for a path that passes validation; an invalid
+                    ' path falls through to the existence check.
+                    If PathHelper.ValidatePath(_settings(OstToPstSettings.SyncFolder.ToString).Value) Then
+                        Directory.CreateDirectory(_settings(OstToPstSettings.SyncFolder.ToString).Value)
+                    End If
+
+                Catch e As DirectoryNotFoundException
+                    Throw
+
+                End Try
+
+
+                If PathHelper.DirectoryExists(_settings(OstToPstSettings.SyncFolder.ToString).Value, dirHepperError) Then
+                    Return True
+                Else
+                    Return False
+                End If
+            Else
+                Return False
+            End If
+        End Function
+
+
+        Public Sub Synchronize(ByVal scheduledSync As Boolean)
+
+        End Sub
+
+#End Region
+
+#Region "Private methods"
+
+        ''' <summary>
+        ''' An empty dictionary counts as unchanged and returns True.
+        ''' </summary>
+        Private Function AllStoresUnchanged(ByRef syncBeStores As Dictionary(Of Guid, FTSyncBEStore)) As Boolean
+            For Each pair As KeyValuePair(Of Guid, FTSyncBEStore) In syncBeStores
+                If Not pair.Value.NothingChanged Then
+                    Return False
+                End If
+            Next
+
+            Return True
+        End Function
+
+        Private Sub RemoveUnchangedStores(ByRef syncBeStores As Dictionary(Of Guid, FTSyncBEStore))
+            ' Keys are collected first because removing entries while enumerating the dictionary
+            ' would throw.
+            Dim keysToRemove As New List(Of Guid)
+
+            For Each pair As KeyValuePair(Of Guid, FTSyncBEStore) In syncBeStores
+                If pair.Value.NothingChanged Then
+                    keysToRemove.Add(pair.Key)
+                End If
+            Next
+            For Each keyToRemove As Guid In keysToRemove
+                syncBeStores.Remove(keyToRemove)
+            Next
+        End Sub
+
+        Private syncBeRdoStores As Dictionary(Of Guid, FTSyncBEStore) = New Dictionary(Of Guid, FTSyncBEStore)
+
+        Private Sub CloseOutlook()
+            Dim storeHash As String
+            Try
+
+                If syncBeRdoStores IsNot Nothing Then
+                    For Each rdoStore As FTSyncBEStore In syncBeRdoStores.Values
+                        rdoStore.Release()
+                    Next
+
+                    _outlookFoldersSync.NewItemsLeftCollection = Nothing
+                    _outlookFoldersSync.NewItemsRightCollection = Nothing
+                    _outlookFoldersSync.NewPairsCollection = Nothing
+                    _outlookFoldersSync.ModifiedItemsLeftCollection = Nothing
+                    _outlookFoldersSync.ModifiedItemsRightCollection = Nothing
+                    _outlookFoldersSync.DeletesLeftCollection = Nothing
+                    _outlookFoldersSync.DeletesRightCollection = Nothing
+
+                    ' Two collect-and-wait passes run pending finalizers so that objects dropped
+                    ' above are gone before the file times on the store files are restored.
+                    Try
+                        GC.Collect()
+                        GC.WaitForPendingFinalizers()
+                    Catch
+                    End Try
+
+                    Try
+                        GC.Collect()
+                        GC.WaitForPendingFinalizers()
+                    Catch
+                    End Try
+
+                    For Each rdoStore As FTSyncBEStore In syncBeRdoStores.Values
+                        ' File times are restored before the hash is taken, so the stored hash
+                        ' reflects the restored times.
+                        FileTimeUtils.RestoreFileTimes(rdoStore.LeftStorePath)
+
+                        storeHash = FileTimeUtils.GetFileTimeHash(rdoStore.LeftStorePath)
+                        FTDbProvider.SetStoreHash(rdoStore.LeftStorePath, storeHash)
+                    Next
+
+                    syncBeRdoStores.Clear()
+                    Utils.FileTimeUtils.ClearFileTimes()
+                End If
+            Catch ex As Exception
+                FTLog.Error(ex.Message)
+            Finally
+                ' The dictionary is left as Nothing even after an error, so a second call does
+                ' nothing until LoadStores assigns new stores.
+                syncBeRdoStores = Nothing
+            End Try
+        End Sub
+
+        Private Sub LoadStores(ByVal rightPath As String, ByVal backgroundWorker As System.ComponentModel.BackgroundWorker, ByVal e As System.ComponentModel.DoWorkEventArgs, ByRef notFoundSourceFiles As String, ByRef createdFileNames As System.Collections.ArrayList)
+            Dim profiles As System.Collections.Specialized.StringCollection, openNonCached As Boolean
+            profiles = _settings(OstToPstSettings.ProfNames.ToString).Value
+            ' The non-cached option is read from the setting's default value, not its configured
+            ' value.
+            openNonCached = _settings(OstToPstSettings.OpenNonCachedProfiles.ToString).DefaultValue
+
+            ' Cancellation marks the run Canceled but does not stop the store loading below.
+            If backgroundWorker.CancellationPending Then
+                e.Cancel = True
+                _syncStatus = FtSyncStatus.Canceled
+            End If
+
+            ' Loading runs even when cancellation is pending, and the result replaces the whole
+            ' store dictionary that CloseOutlook later releases.
+            syncBeRdoStores = CType(_storeHelper, FTStoreAgent).GetBEProfileStores(rightPath, openNonCached, profiles, False, _settings(OstToPstSettings.DeleteSharedProfiles.ToString).Value, notFoundSourceFiles, createdFileNames)
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            ' Does nothing if PrepareSynchronization never created the store agent.
+            If _storeHelper IsNot Nothing Then _storeHelper.Dispose()
+        End Sub
+
+        Private Sub PrepareSynchronization(ByVal backgroundWorker As System.ComponentModel.BackgroundWorker, ByVal e As System.ComponentModel.DoWorkEventArgs)
+
+            Try
+                FTLog.Information(My.Resources.AllTexts.Errors_Seperator)
+                FTLog.Information(String.Format(My.Resources.AllTexts.Errors_SyncStarted, _syncStart))
+
+                'path validation block --START--
+                'validate destination folder
+                Dim dirHepperError As FileSystem.PathHelper.PathErrors
+                If Not PathHelper.DirectoryExists(_settings(OstToPstSettings.SyncFolder.ToString).Value, dirHepperError) Then
+                    ' Any nonzero PathErrors value counts as an error here.
+                    If dirHepperError Then
+                        _syncStatus = FtSyncStatus.Failed
+                        ' The folder is only created when the error is neither CreateSubfolders
+                        ' nor FolderNotSet; otherwise the status stays Failed.
+                        If Not (dirHepperError = FileSystem.PathHelper.PathErrors.CreateSubfolders) And Not (dirHepperError = FileSystem.PathHelper.PathErrors.FolderNotSet) Then
+                            If Not CreateDirs() Then
+                                _syncStatus = FtSyncStatus.Failed
+                            Else
+                                _syncCommon.ConfigureLocalLog()
+                                _syncCommon.ConfigureServerLog()
+                                ' Log size and file count come from the settings' default values,
+                                ' not the configured values.
+                                FTLog.TruncateLogs(FTLog.LogFolder, _settings(OstToPstSettings.LogMaxSize.ToString).DefaultValue, _settings.Items(OstToPstSettings.LogMaxFilesNumber.ToString).DefaultValue)
+                                FTLog.TruncateLogs(_settings(OstToPstSettings.SyncFolder.ToString).Value, _settings(OstToPstSettings.LogMaxSize.ToString).DefaultValue, _settings.Items(OstToPstSettings.LogMaxFilesNumber.ToString).DefaultValue)
+                                _syncStatus = FtSyncStatus.InProgress
+                            End If
+
+                        End If
+                    End If
+                Else
+                    _syncCommon.ConfigureLocalLog()
+                    _syncCommon.ConfigureServerLog()
+                    FTLog.TruncateLogs(FTLog.LogFolder, _settings(OstToPstSettings.LogMaxSize.ToString).DefaultValue, _settings.Items(OstToPstSettings.LogMaxFilesNumber.ToString).DefaultValue)
+                    FTLog.TruncateLogs(_settings(OstToPstSettings.SyncFolder.ToString).Value, _settings(OstToPstSettings.LogMaxSize.ToString).DefaultValue, _settings.Items(OstToPstSettings.LogMaxFilesNumber.ToString).DefaultValue)
+                End If
+
+
+                ' Only InProgress lets setup continue; any other status, including the initial 0,
+                ' raises DestinationNotAvailableException.
+                If _syncStatus <> FtSyncStatus.InProgress Then
+                    Throw New DestinationNotAvailableException(String.Format(My.Resources.AllTexts.Errors_DestFldNotAvail, _settings(OstToPstSettings.SyncFolder.ToString).Value))
+                End If
+
+
+                _outlookFoldersSync.NewItemsLeftCollection = New Collection
+                _outlookFoldersSync.NewItemsRightCollection = New Collection
+                _outlookFoldersSync.NewPairsCollection = New Collection
+                _outlookFoldersSync.ModifiedItemsLeftCollection = New Collection
+                _outlookFoldersSync.ModifiedItemsRightCollection = New Collection
+                _outlookFoldersSync.DeletesLeftCollection = New Collection
+                _outlookFoldersSync.DeletesRightCollection = New Collection
+
+                ' Passwords are stored only when the setting matches "AskAndStore" exactly; the
+                ' comparison is case-sensitive.
+                _savePassword = _settings(OstToPstSettings.PasswordSaving.ToString).Value.Equals("AskAndStore")
+
+                ' Cancellation only flags the event arguments; the remaining setup still runs.
+                If backgroundWorker.CancellationPending Then
+                    e.Cancel = True
+                End If
+
+                _skipPassworded = False
+                AllFiltersOff = _settings.AllFiltersOff 'If all filters turned off set AllFiltersOff to true
+                Dim strAppPassword As String = String.Empty
+                ' A fresh error list is created per run and shared with the new store agent.
+                _syncErrors = New FTSyncErrors
+                _storeHelper = New FTStoreAgent(_syncErrors, _savePassword, _skipPassworded, _productShortname, AllFiltersOff, strAppPassword)
+
+                ' The error count is reset only after setup succeeds, so errors logged during path
+                ' checks are cleared too.
+                FTLog.ErrorCount = 0
+
+            Catch ex As DirectoryNotFoundException
+                Throw
+            Catch ex As DestinationNotAvailableException
+                Throw
+
+            Catch ex As Exception
+                FTLog.Error(ex.Message)
+                _syncStatus = FtSyncStatus.Error
+            End Try
+
+        End Sub
+
+
+#End Region
+    End Class
+End Namespace
