@@ -36,7 +36,11 @@ namespace JaldaRel.PstBackup.Data {
             SyncInLastMonthsCalendar,
             SyncInLastMonthsTasks,
             SyncInLastMonthsJournal,
-            SyncInLastMonthsMails
+            SyncInLastMonthsMails,
+            ClientID,
+            ConvertingExtension,
+            OpenNonCachedProfiles,
+            DeleteSharedProfiles
         }
 
 
@@ -47,7 +51,8 @@ namespace JaldaRel.PstBackup.Data {
             Activated,
             Trial,
             TrialExpired,
-            ActivatedUpgradable
+            ActivatedUpgradable,
+            Disabled
         }
 
         /// <summary>
@@ -61,7 +66,9 @@ namespace JaldaRel.PstBackup.Data {
             WrongActivationCode = -2,
             AlreadyActivated = -3,
             ActivationLimitExceeded = -4,
-            NotInitializedError = -100
+            NotInitializedError = -100,
+            TrialEnabled = 2,
+            TrialExpired = -5
         }
 
         /// <summary>

@@ -61,7 +61,7 @@ Public Class ConnectedOstManager
             End If
 
         End If
-        Return OutlookFileType.none
+        Return OutlookFileType.Unknown
     End Function
 
     Public Shared Function ChangeFileNameExtension(ByVal fileName As String, ByVal changeToType As OutlookFileType) As String
@@ -100,11 +100,11 @@ Public Class ConnectedOstManager
         Dim myTime As New DateTime()
         ' The stored daily time is read only when it is non-empty and not the default; the
         ' standard parse is tried first, then the military format.
-        If Not String.IsNullOrEmpty(CType(settings(OstToPstSettings.DailyConversion.ToString()).Value, String)) And _
-            (Not settings(OstToPstSettings.DailyConversion.ToString()).IsDefault) Then
-            If Not DateTime.TryParse(CType(settings(OstToPstSettings.DailyConversion.ToString()).Value, String), myTime) Then
+        If Not String.IsNullOrEmpty(CType(settings(OstToPstSettings.SyncStartTime.ToString()).Value, String)) And _
+            (Not settings(OstToPstSettings.SyncStartTime.ToString()).IsDefault) Then
+            If Not DateTime.TryParse(CType(settings(OstToPstSettings.SyncStartTime.ToString()).Value, String), myTime) Then
                 Try
-                    myTime = SystemTime.ParseMilitaryTime(CType(settings(OstToPstSettings.DailyConversion.ToString()).Value, String))
+                    myTime = SystemTime.ParseMilitaryTime(CType(settings(OstToPstSettings.SyncStartTime.ToString()).Value, String))
 
                 Catch ex As Exception
                     ' myTime is not defined - we can not retreive stored date-time, so nor time to convert files daily
@@ -151,7 +151,7 @@ Public Class ConnectedOstManager
 
         ' CInt throws here if the stored interval is not numeric, and this line is outside any
         ' Try.
-        Select Case CInt(settings(OstToPstSettings.ConversionInterval.ToString()).Value)
+        Select Case CInt(settings(OstToPstSettings.SyncInterval.ToString()).Value)
             Case 0
                 drpStartConversionTime.SelectedIndex = 0
             Case 1
@@ -170,10 +170,10 @@ Public Class ConnectedOstManager
 
                     ' A value that is not a whole number of days is shown in hours, otherwise
                     ' in days, e.g. 36 shows as 36 hours and 48 as 2 days.
-                    If CInt(settings(OstToPstSettings.ConversionInterval.ToString()).Value) Mod 24 > 0 Then
-                        drpStartConversionTime.Items.Add((My.Resources.AllTexts.Schedule_CustomItem + " " + (String.Format(My.Resources.AllTexts.Schedule_SyncIntervalHours, CInt(settings(OstToPstSettings.ConversionInterval.ToString()).Value).ToString()))))
+                    If CInt(settings(OstToPstSettings.SyncInterval.ToString()).Value) Mod 24 > 0 Then
+                        drpStartConversionTime.Items.Add((My.Resources.AllTexts.Schedule_CustomItem + " " + (String.Format(My.Resources.AllTexts.Schedule_SyncIntervalHours, CInt(settings(OstToPstSettings.SyncInterval.ToString()).Value).ToString()))))
                     Else
-                        Dim daysNo As Integer = CInt(settings(OstToPstSettings.ConversionInterval.ToString()).Value) \ 24
+                        Dim daysNo As Integer = CInt(settings(OstToPstSettings.SyncInterval.ToString()).Value) \ 24
                         ' multiply of days
                         If daysNo = 1 Then
                             drpStartConversionTime.Items.Add((My.Resources.AllTexts.Schedule_CustomItem + " " + (My.Resources.AllTexts.Schedule_SyncIntervalDay)))
@@ -184,7 +184,7 @@ Public Class ConnectedOstManager
 
                     End If
                     ' set custom value index
-                    drpStartConversionTime.Tag = ((settings(OstToPstSettings.ConversionInterval.ToString())).Value)
+                    drpStartConversionTime.Tag = ((settings(OstToPstSettings.SyncInterval.ToString())).Value)
                     ' Index 6 is the custom item appended just above, because the six fixed
                     ' entries always come first; Tag keeps the raw hour count so SaveSettings
                     ' can write it back unchanged.
@@ -434,7 +434,7 @@ Public Class ConnectedOstManager
                     If filesSelected > 0 Then
                         ' The stored path list and ItemsForConvert are rebuilt from scratch,
                         ' so files that are no longer in the list drop out as well.
-                        CType(settings(OstToPstSettings.FolderPathStringList.ToString()).Value, System.Collections.Specialized.StringCollection).Clear()
+                        CType(settings(OstToPstSettings.OSTToConvert.ToString()).Value, System.Collections.Specialized.StringCollection).Clear()
                         Me.ItemsForConvert.Clear()
 
                         For Each listItem As ListViewItemEx In foldersList.Items
@@ -454,15 +454,15 @@ Public Class ConnectedOstManager
                                     ' Indeterminate means the file is selected with a folder
                                     ' filter on, so it counts as selected just like Checked.
                                     If chkBox1.CheckState = CheckState.Checked Or chkBox1.CheckState = CheckState.Indeterminate Then
-                                        If Not CType(settings(OstToPstSettings.FolderPathStringList.ToString()).Value, System.Collections.Specialized.StringCollection).Contains(ostEx) Then
+                                        If Not CType(settings(OstToPstSettings.OSTToConvert.ToString()).Value, System.Collections.Specialized.StringCollection).Contains(ostEx) Then
                                             Me.ItemsForConvert.Add(New FilesToConvert(chkBox1.Text, System.IO.Path.GetFileName(ostEx), ostEx))
-                                            CType(settings(OstToPstSettings.FolderPathStringList.ToString()).Value, System.Collections.Specialized.StringCollection).Add(ostEx)  ' backup
+                                            CType(settings(OstToPstSettings.OSTToConvert.ToString()).Value, System.Collections.Specialized.StringCollection).Add(ostEx)  ' backup
                                         End If
 
                                     Else
-                                        If CType(settings(OstToPstSettings.FolderPathStringList.ToString()).Value, System.Collections.Specialized.StringCollection).Contains(ostEx) Then
+                                        If CType(settings(OstToPstSettings.OSTToConvert.ToString()).Value, System.Collections.Specialized.StringCollection).Contains(ostEx) Then
                                             Me.ItemsForConvert.GetConnectedFiles.Remove(ostEx) ' main
-                                            CType(settings(OstToPstSettings.FolderPathStringList.ToString()).Value, System.Collections.Specialized.StringCollection).Remove(ostEx) ' backup
+                                            CType(settings(OstToPstSettings.OSTToConvert.ToString()).Value, System.Collections.Specialized.StringCollection).Remove(ostEx) ' backup
                                         End If
                                     End If
 
@@ -473,7 +473,7 @@ Public Class ConnectedOstManager
 
 
                         Next
-                        settings(OstToPstSettings.FolderPathStringList.ToString()).IsUserModified = True
+                        settings(OstToPstSettings.OSTToConvert.ToString()).IsUserModified = True
 
                     Else
                         Return False
@@ -488,26 +488,26 @@ Public Class ConnectedOstManager
                 FTLog.Error(My.Resources.AllTexts.Errors_Opt3)
             End Try
 
-            Dim currentSyncInterval As Integer = (CInt(settings(OstToPstSettings.ConversionInterval.ToString()).Value))
+            Dim currentSyncInterval As Integer = (CInt(settings(OstToPstSettings.SyncInterval.ToString()).Value))
 
             ' The interval is also written when it still holds the default, so the default
             ' becomes a stored user value.
-            If setSyncInterval AndAlso (Not (currentSyncInterval = minutssConversionInterval) Or settings(OstToPstSettings.ConversionInterval.ToString()).IsDefault) Then
-                settings(OstToPstSettings.ConversionInterval.ToString()).Value = minutssConversionInterval
+            If setSyncInterval AndAlso (Not (currentSyncInterval = minutssConversionInterval) Or settings(OstToPstSettings.SyncInterval.ToString()).IsDefault) Then
+                settings(OstToPstSettings.SyncInterval.ToString()).Value = minutssConversionInterval
                 scheduleChanged = True
             End If
 
 
-            Dim currentDaylyTime As String = CType(settings(OstToPstSettings.DailyConversion.ToString()).Value, String)
+            Dim currentDaylyTime As String = CType(settings(OstToPstSettings.SyncStartTime.ToString()).Value, String)
             ' A changed daily time is marked non-default; otherwise a default daily time is
             ' reset to empty.
             If setSyncInterval AndAlso Not currentDaylyTime.Equals(dailyTime) Then
-                settings(OstToPstSettings.DailyConversion.ToString()).Value = dailyTime
-                settings(OstToPstSettings.DailyConversion.ToString()).IsDefault = False
+                settings(OstToPstSettings.SyncStartTime.ToString()).Value = dailyTime
+                settings(OstToPstSettings.SyncStartTime.ToString()).IsDefault = False
                 scheduleChanged = True
             Else
-                If settings(OstToPstSettings.DailyConversion.ToString()).IsDefault Then
-                    settings(OstToPstSettings.DailyConversion.ToString()).Value = String.Empty
+                If settings(OstToPstSettings.SyncStartTime.ToString()).IsDefault Then
+                    settings(OstToPstSettings.SyncStartTime.ToString()).Value = String.Empty
 
                 End If
             End If

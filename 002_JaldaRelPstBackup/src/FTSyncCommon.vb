@@ -57,7 +57,7 @@ Public Class FTSyncCommon
 
     Public ReadOnly Property IsBusy As Boolean
         Get
-            If MainSynchronizer IsNot Nothing Then
+            If _mainSynchronizer Is Nothing Then
                 Return False
             End If
             Return Synchronizing
@@ -75,6 +75,17 @@ Public Class FTSyncCommon
             _mainSynchronizer = value
         End Set
     End Property
+
+    ''' <summary>
+    ''' Takes the outcome of a backup run.
+    ''' </summary>
+    Private Sub MainSynchronizer_SyncCompleted(ByVal result As JaldaRel.PstBackup.Data.Classes.ConvertResult, ByVal errors As FTSyncErrors) Handles _mainSynchronizer.SyncCompleted
+        SyncStatus = result.SyncStatus
+        SyncErrors = errors
+        SyncScheduledResult = FTMainSync._scheduledSync
+        SyncResultRecieved = True
+        Synchronizing = False
+    End Sub
 
 #Region "Helper methods"
 
@@ -132,7 +143,7 @@ Public Class FTSyncCommon
     End Sub
 
     Public Shared Sub PerformanceOutput(message As String)
-
+        FTLog.Debug(message)
     End Sub
 
 
@@ -148,11 +159,11 @@ Public Class FTSyncCommon
     Public Shared Function GetActivationCode(Optional encrypted As Boolean = True) As String
         Try
             Dim actCode As String = String.Empty
-            If Not String.IsNullOrEmpty(CType(_settings(OstToPstSettings.ActCode.ToString).Value, String)) Then
+            If Not String.IsNullOrEmpty(CType(_settings(OstToPstSettings.ActivationCode.ToString).Value, String)) Then
                 If encrypted Then
-                    actCode = FTEncryption.EncryptActCode(CType(_settings(OstToPstSettings.ActCode.ToString).Value, String))
+                    actCode = FTEncryption.EncryptActCode(CType(_settings(OstToPstSettings.ActivationCode.ToString).Value, String))
                 Else
-                    actCode = CType(_settings(OstToPstSettings.ActCode.ToString).Value, String)
+                    actCode = CType(_settings(OstToPstSettings.ActivationCode.ToString).Value, String)
                 End If
             End If
             Return actCode
@@ -168,7 +179,7 @@ Public Class FTSyncCommon
     ''' </summary>
     Public Sub IncreaseErrorCounter(ByRef errorCounter As Integer, errorText As String)
         Try
-            Dim errLimit As Integer = CInt(_settings(OstToPstSettings.ErrLimit.ToString).DefaultValue)
+            Dim errLimit As Integer = CInt(_settings(OstToPstSettings.FailuresLimit.ToString).DefaultValue)
             If errorCounter < errLimit Then
                 errorCounter += 1
             Else
@@ -237,13 +248,13 @@ Public Class FTSyncCommon
         Dim oRes As Integer = -100
         Try
             oRes = oLib4Team.GetRest()
-            If oRes = 0 Then Return ActivationStatus.ActivationStatusOK
-            If oRes > 0 Then Return ActivationStatus.ActivationStatusTrail
-            If oRes = -2 Then Return ActivationStatus.ActivationStatusExpired
-            Return ActivationStatus.ActivationStatusDisabled
+            If oRes = 0 Then Return ActivationStatus.Activated
+            If oRes > 0 Then Return ActivationStatus.Trial
+            If oRes = -2 Then Return ActivationStatus.TrialExpired
+            Return ActivationStatus.Disabled
         Catch ex As Exception
             FTLog.Error(ex.Message)
-            Return ActivationStatus.ActivationStatusDisabled
+            Return ActivationStatus.Disabled
         End Try
     End Function
 
@@ -259,7 +270,7 @@ Public Class FTSyncCommon
         Dim tmpString As String
 
         Try
-            If ActivationError = ActivationErrorStatus.Enabled_Trial Or ActivationError = ActivationErrorStatus.Disabled_InvalidCode Then Exit Sub
+            If ActivationError = ActivationErrorStatus.TrialEnabled Or ActivationError = ActivationErrorStatus.WrongActivationCode Then Exit Sub
 
             ' Sets up the server listener before the ServerError calls below.
             ConfigureServerLog()
@@ -302,16 +313,16 @@ Public Class FTSyncCommon
         Dim description As String = String.Empty
         Try
             Select Case errorCode
-                Case ActivationErrorStatus.Expired_OutOfTime
+                Case ActivationErrorStatus.TrialExpired
                     description = My.Resources.AllTexts.Errors_ActErrCode1
                     Exit Select
-                Case ActivationErrorStatus.Disabled_OutOfMachines
+                Case ActivationErrorStatus.ActivationLimitExceeded
                     description = My.Resources.AllTexts.Errors_ActErrCode2
                     Exit Select
-                Case ActivationErrorStatus.Disabled_NotInstalled
+                Case ActivationErrorStatus.NotInitializedError
                     description = My.Resources.AllTexts.Errors_ActErrCode3
                     Exit Select
-                Case ActivationErrorStatus.Disabled_NoError
+                Case ActivationErrorStatus.OperationOK
                     description = My.Resources.AllTexts.Errors_ActErrCode4
                     Exit Select
                 Case Else
@@ -325,7 +336,7 @@ Public Class FTSyncCommon
     End Function
 
     Private Shared Function GetActivationErrorCode() As ActivationErrorStatus
-        Return ActivationErrorStatus.Disabled_NoError
+        Return ActivationErrorStatus.OperationOK
     End Function
 
     ''' <summary>

@@ -748,6 +748,15 @@ Public Class Ost2PstResourcesAllTexts
     End Property
 
     '''<summary>
+    '''  Looks up a localized string similar to ----------------------------------------.
+    '''</summary>
+    Friend ReadOnly Property Errors_Seperator() As String
+        Get
+            Return ResourceManager.GetString("Errors_Seperator", resourceCulture)
+        End Get
+    End Property
+
+    '''<summary>
     '''  Looks up a localized string similar to Sync started....
     '''</summary>
     Friend ReadOnly Property Errors_SyncStarted() As String

@@ -50,7 +50,7 @@ Public Class PstFileAddToOutlookManager
             ' forced, so that no reference to the session stays alive before Outlook is
             ' reached.
             session.Logoff()
-            Marshal.FinalReleaseComObject(session)
+            FTSyncCommon.ReleaseComObject(session)
             GC.Collect()
             GC.WaitForPendingFinalizers()
 

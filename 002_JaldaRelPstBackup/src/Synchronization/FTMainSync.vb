@@ -41,6 +41,10 @@ Namespace Synchronization
 
         Private WithEvents AppChange As FTApplySyncChanges = Nothing
         Private WithEvents OutlookSync As FTOutlookSynchronization = Nothing
+        Private WithEvents _worker As System.ComponentModel.BackgroundWorker
+
+        Public Event ProgressChanged(ByVal percent As Integer)
+        Public Event SyncCompleted(ByVal result As Classes.ConvertResult, ByVal syncErrors As FTSyncErrors)
 
 #End Region
 
@@ -66,7 +70,7 @@ Namespace Synchronization
         ''' result depends on whether the folder exists after the attempt.
         ''' </summary>
         Private Function CreateDirs() As Boolean
-            If CBool(_settings(OstToPstSettings.CreateSubfolders.ToString).Value) Then
+            If CBool(_settings(OstToPstSettings.CreateDestinationPath.ToString).Value) Then
 
                 Dim dirHepperError As FileSystem.PathHelper.PathErrors
 
@@ -74,8 +78,8 @@ Namespace Synchronization
 
                     ' The folder is only created for a path that passes validation; an invalid
                     ' path falls through to the existence check.
-                    If PathHelper.ValidatePath(_settings(OstToPstSettings.SyncFolder.ToString).Value) Then
-                        Directory.CreateDirectory(_settings(OstToPstSettings.SyncFolder.ToString).Value)
+                    If PathHelper.ValidatePath(_settings(OstToPstSettings.DestinationPath.ToString).Value) Then
+                        Directory.CreateDirectory(_settings(OstToPstSettings.DestinationPath.ToString).Value)
                     End If
 
                 Catch e As DirectoryNotFoundException
@@ -84,7 +88,7 @@ Namespace Synchronization
                 End Try
 
 
-                If PathHelper.DirectoryExists(_settings(OstToPstSettings.SyncFolder.ToString).Value, dirHepperError) Then
+                If PathHelper.DirectoryExists(_settings(OstToPstSettings.DestinationPath.ToString).Value, dirHepperError) Then
                     Return True
                 Else
                     Return False
@@ -95,13 +99,80 @@ Namespace Synchronization
         End Function
 
 
+        ''' <summary>
+        ''' Starts the backup on a BackgroundWorker; its progress comes by ProgressChanged and its
+        ''' outcome by SyncCompleted.
+        ''' </summary>
         Public Sub Synchronize(ByVal scheduledSync As Boolean)
-
+            _scheduledSync = scheduledSync
+            _syncStatus = FtSyncStatus.SyncStarted
+            _syncStart = DateTime.Now
+            FTSyncCommon.Synchronizing = True
+            _worker = New System.ComponentModel.BackgroundWorker With {.WorkerReportsProgress = True, .WorkerSupportsCancellation = True}
+            _worker.RunWorkerAsync()
         End Sub
 
 #End Region
 
 #Region "Private methods"
+
+        Private Sub Worker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles _worker.DoWork
+            Dim notFoundSourceFiles As String = String.Empty
+            Dim createdFileNames As New System.Collections.ArrayList
+            Try
+                PrepareSynchronization(_worker, e)
+                If _syncStatus <> FtSyncStatus.SyncStarted Then
+                    e.Result = New Classes.ConvertResult(_syncStatus)
+                    Return
+                End If
+                _worker.ReportProgress(Consts.PrgBarReadDataBeforeSync)
+
+                LoadStores(_settings(OstToPstSettings.DestinationPath.ToString).Value, _worker, e, notFoundSourceFiles, createdFileNames)
+                _worker.ReportProgress(Consts.PrgBarLoadItemsBeforeSynctValue)
+                If Not String.IsNullOrEmpty(notFoundSourceFiles) Then Throw New SourceNotAvailableException(notFoundSourceFiles)
+                If syncBeRdoStores.Count = 0 Then
+                    e.Result = New Classes.ConvertResult(FtSyncStatus.NoFiles)
+                    Return
+                End If
+
+                If Not AllStoresUnchanged(syncBeRdoStores) Then
+                    RemoveUnchangedStores(syncBeRdoStores)
+                    _worker.ReportProgress(Consts.PrgBarSyncStartValue)
+                    OutlookSync = New FTOutlookSynchronization(_outlookFoldersSync, _syncCommon.UseIndexingThread())
+                    OutlookSync.Synchronize(syncBeRdoStores, _worker, e)
+                    AppChange = New FTApplySyncChanges()
+                    AppChange.ApplyChanges(_outlookFoldersSync, syncBeRdoStores, CBool(_settings(OstToPstSettings.DeleteDeletedItems.ToString).Value), _syncErrors)
+                End If
+                _worker.ReportProgress(100)
+                e.Result = New Classes.ConvertResult(FtSyncStatus.SyncComplete) With {.FileNamesList = createdFileNames}
+            Catch ex As DestinationNotAvailableException
+                FTLog.Error(ex.Message)
+                e.Result = New Classes.ConvertResult(FtSyncStatus.DestinationNotAvailable)
+            Catch ex As SourceNotAvailableException
+                FTLog.Error(ex.Message)
+                e.Result = New Classes.ConvertResult(FtSyncStatus.SourceNotAvailable)
+            Catch ex As Exception
+                FTLog.Error(ex.Message)
+                e.Result = New Classes.ConvertResult(FtSyncStatus.SyncFailed)
+            Finally
+                CloseOutlook()
+            End Try
+        End Sub
+
+        Private Sub Worker_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles _worker.ProgressChanged
+            RaiseEvent ProgressChanged(e.ProgressPercentage)
+        End Sub
+
+        Private Sub Worker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles _worker.RunWorkerCompleted
+            Dim result As Classes.ConvertResult = CType(e.Result, Classes.ConvertResult)
+            _syncFinish = DateTime.Now
+            FTLog.Information(String.Format("{0} {1}", result.SyncStatus, _syncFinish))
+            RaiseEvent SyncCompleted(result, _syncErrors)
+        End Sub
+
+        Private Sub Sync_Progress(ByVal value As Integer) Handles OutlookSync.Progress, AppChange.Progress
+            _worker.ReportProgress(value)
+        End Sub
 
         ''' <summary>
         ''' An empty dictionary counts as unchanged and returns True.
@@ -187,7 +258,7 @@ Namespace Synchronization
 
         Private Sub LoadStores(ByVal rightPath As String, ByVal backgroundWorker As System.ComponentModel.BackgroundWorker, ByVal e As System.ComponentModel.DoWorkEventArgs, ByRef notFoundSourceFiles As String, ByRef createdFileNames As System.Collections.ArrayList)
             Dim profiles As System.Collections.Specialized.StringCollection, openNonCached As Boolean
-            profiles = _settings(OstToPstSettings.ProfNames.ToString).Value
+            profiles = _settings(OstToPstSettings.OSTToConvert.ToString).Value
             ' The non-cached option is read from the setting's default value, not its configured
             ' value.
             openNonCached = _settings(OstToPstSettings.OpenNonCachedProfiles.ToString).DefaultValue
@@ -195,7 +266,7 @@ Namespace Synchronization
             ' Cancellation marks the run Canceled but does not stop the store loading below.
             If backgroundWorker.CancellationPending Then
                 e.Cancel = True
-                _syncStatus = FtSyncStatus.Canceled
+                _syncStatus = FtSyncStatus.CanceledByUser
             End If
 
             ' Loading runs even when cancellation is pending, and the result replaces the whole
@@ -217,23 +288,23 @@ Namespace Synchronization
                 'path validation block --START--
                 'validate destination folder
                 Dim dirHepperError As FileSystem.PathHelper.PathErrors
-                If Not PathHelper.DirectoryExists(_settings(OstToPstSettings.SyncFolder.ToString).Value, dirHepperError) Then
+                If Not PathHelper.DirectoryExists(_settings(OstToPstSettings.DestinationPath.ToString).Value, dirHepperError) Then
                     ' Any nonzero PathErrors value counts as an error here.
                     If dirHepperError Then
-                        _syncStatus = FtSyncStatus.Failed
+                        _syncStatus = FtSyncStatus.SyncFailed
                         ' The folder is only created when the error is neither CreateSubfolders
                         ' nor FolderNotSet; otherwise the status stays Failed.
                         If Not (dirHepperError = FileSystem.PathHelper.PathErrors.CreateSubfolders) And Not (dirHepperError = FileSystem.PathHelper.PathErrors.FolderNotSet) Then
                             If Not CreateDirs() Then
-                                _syncStatus = FtSyncStatus.Failed
+                                _syncStatus = FtSyncStatus.SyncFailed
                             Else
                                 _syncCommon.ConfigureLocalLog()
                                 _syncCommon.ConfigureServerLog()
                                 ' Log size and file count come from the settings' default values,
                                 ' not the configured values.
-                                FTLog.TruncateLogs(FTLog.LogFolder, _settings(OstToPstSettings.LogMaxSize.ToString).DefaultValue, _settings.Items(OstToPstSettings.LogMaxFilesNumber.ToString).DefaultValue)
-                                FTLog.TruncateLogs(_settings(OstToPstSettings.SyncFolder.ToString).Value, _settings(OstToPstSettings.LogMaxSize.ToString).DefaultValue, _settings.Items(OstToPstSettings.LogMaxFilesNumber.ToString).DefaultValue)
-                                _syncStatus = FtSyncStatus.InProgress
+                                FTLog.TruncateLogs(FTLog.LogFolder, _settings(OstToPstSettings.TruncateLogsWhenExceed.ToString).DefaultValue, _settings.Items(OstToPstSettings.TruncateLogsTo.ToString).DefaultValue)
+                                FTLog.TruncateLogs(_settings(OstToPstSettings.DestinationPath.ToString).Value, _settings(OstToPstSettings.TruncateLogsWhenExceed.ToString).DefaultValue, _settings.Items(OstToPstSettings.TruncateLogsTo.ToString).DefaultValue)
+                                _syncStatus = FtSyncStatus.SyncStarted
                             End If
 
                         End If
@@ -241,15 +312,15 @@ Namespace Synchronization
                 Else
                     _syncCommon.ConfigureLocalLog()
                     _syncCommon.ConfigureServerLog()
-                    FTLog.TruncateLogs(FTLog.LogFolder, _settings(OstToPstSettings.LogMaxSize.ToString).DefaultValue, _settings.Items(OstToPstSettings.LogMaxFilesNumber.ToString).DefaultValue)
-                    FTLog.TruncateLogs(_settings(OstToPstSettings.SyncFolder.ToString).Value, _settings(OstToPstSettings.LogMaxSize.ToString).DefaultValue, _settings.Items(OstToPstSettings.LogMaxFilesNumber.ToString).DefaultValue)
+                    FTLog.TruncateLogs(FTLog.LogFolder, _settings(OstToPstSettings.TruncateLogsWhenExceed.ToString).DefaultValue, _settings.Items(OstToPstSettings.TruncateLogsTo.ToString).DefaultValue)
+                    FTLog.TruncateLogs(_settings(OstToPstSettings.DestinationPath.ToString).Value, _settings(OstToPstSettings.TruncateLogsWhenExceed.ToString).DefaultValue, _settings.Items(OstToPstSettings.TruncateLogsTo.ToString).DefaultValue)
                 End If
 
 
                 ' Only InProgress lets setup continue; any other status, including the initial 0,
                 ' raises DestinationNotAvailableException.
-                If _syncStatus <> FtSyncStatus.InProgress Then
-                    Throw New DestinationNotAvailableException(String.Format(My.Resources.AllTexts.Errors_DestFldNotAvail, _settings(OstToPstSettings.SyncFolder.ToString).Value))
+                If _syncStatus <> FtSyncStatus.SyncStarted Then
+                    Throw New DestinationNotAvailableException(String.Format(My.Resources.AllTexts.Errors_DestFldNotAvail, _settings(OstToPstSettings.DestinationPath.ToString).Value))
                 End If
 
 
@@ -263,7 +334,7 @@ Namespace Synchronization
 
                 ' Passwords are stored only when the setting matches "AskAndStore" exactly; the
                 ' comparison is case-sensitive.
-                _savePassword = _settings(OstToPstSettings.PasswordSaving.ToString).Value.Equals("AskAndStore")
+                _savePassword = _settings(OstToPstSettings.PasswordMode.ToString).Value.Equals("AskAndStore")
 
                 ' Cancellation only flags the event arguments; the remaining setup still runs.
                 If backgroundWorker.CancellationPending Then
@@ -288,7 +359,7 @@ Namespace Synchronization
 
             Catch ex As Exception
                 FTLog.Error(ex.Message)
-                _syncStatus = FtSyncStatus.Error
+                _syncStatus = FtSyncStatus.SyncStartFailed
             End Try
 
         End Sub

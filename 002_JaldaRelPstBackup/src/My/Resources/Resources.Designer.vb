@@ -28,6 +28,15 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  Gives every text of the program, looked up through ResourceManager and Culture.
+        '''</summary>
+        Friend ReadOnly Property AllTexts() As Global.JaldaRel.PstBackup.Ost2PstResourcesAllTexts
+            Get
+                Return New Global.JaldaRel.PstBackup.Ost2PstResourcesAllTexts(ResourceManager, Culture)
+            End Get
+        End Property
+
+        '''<summary>
         '''  Overrides the current thread's CurrentUICulture property for all
         '''  resource lookups using this strongly typed resource class.
         '''</summary>

@@ -1,0 +1,16 @@
+Imports JaldaRel.PstBackup.Data.Enums
+
+Public Class HelperTests
+    <Fact>
+    Public Sub GetOutlookFileType_ReadsTheExtensionIgnoringCase()
+        Assert.Equal(OutlookFileType.Pst, ConnectedOstManager.GetOutlookFileType("Box.pst"))
+        Assert.Equal(OutlookFileType.Ost, ConnectedOstManager.GetOutlookFileType("Box.OST"))
+        Assert.Equal(OutlookFileType.Unknown, ConnectedOstManager.GetOutlookFileType("Box.txt"))
+        Assert.Equal(OutlookFileType.Unknown, ConnectedOstManager.GetOutlookFileType(".pst"))
+    End Sub
+
+    <Fact>
+    Public Sub ChangeFileNameExtension_PutsTheTypeInLowerCase()
+        Assert.Equal("Mailbox.pst", ConnectedOstManager.ChangeFileNameExtension("Mailbox.OST", OutlookFileType.Pst))
+    End Sub
+End Class
