@@ -63,7 +63,9 @@ Namespace Synchronization
         ''' already running.
         ''' </summary>
         Public Sub AddToIndex(ByVal SyncDirection As Short, ByRef LeftFolder As RDOFolder, ByRef RightFolder As RDOFolder, ByVal syncID As Integer, ByVal LeftStoreGUID As System.Guid)
-            queue.Enqueue(New IndexingItem(SyncDirection, LeftFolder, RightFolder, syncID, LeftStoreGUID))
+            SyncLock queue
+                queue.Enqueue(New IndexingItem(SyncDirection, LeftFolder, RightFolder, syncID, LeftStoreGUID))
+            End SyncLock
             Try
                 FTLog.Debug("Indexing Thread: New Folder Pair Enqueued (" & CType(LeftFolder, Redemption.RDOFolder2).FolderPath & ", " & CType(RightFolder, Redemption.RDOFolder2).FolderPath & ") Items in Queue = " & queue.Count.ToString)
             Catch
@@ -75,7 +77,7 @@ Namespace Synchronization
             Try
                 ' Keeps polling an empty queue until FinishedAdding is set, so pairs added during
                 ' a run are not lost.
-                While (queue.Count > 0 Or Not FinishedAdding)
+                While (Not FinishedAdding Or queue.Count > 0)
                     Dim nextItem As IndexingItem? = Nothing
                     SyncLock queue
                         If queue.Count > 0 Then
