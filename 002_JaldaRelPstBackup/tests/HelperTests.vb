@@ -10,6 +10,13 @@ Public Class HelperTests
     End Sub
 
     <Fact>
+    Public Sub ReleaseComObject_LeavesAnObjectThatIsNotComAndClearsTheReference()
+        Dim reference As Object = New Object
+        FTSyncCommon.ReleaseComObject(reference)
+        Assert.Null(reference)
+    End Sub
+
+    <Fact>
     Public Sub ChangeFileNameExtension_PutsTheTypeInLowerCase()
         Assert.Equal("Mailbox.pst", ConnectedOstManager.ChangeFileNameExtension("Mailbox.OST", OutlookFileType.Pst))
     End Sub
