@@ -1,6 +1,7 @@
 // Stand-in for the maker's JaldaRel.Database library: one plain text file, FTDb.txt, instead of a
-// database. Each change is appended as a line: "H" store path and hash, "P" folder, item, pair and
-// time of an item pair, "D" item of a removed pair; reading the lines in order gives the state.
+// database. Each change is appended as a line: "H" store path and hash; "P" backup folder, source
+// item, backup item and the source item's time of an item pair; "D" backup folder and source item
+// of a removed pair. Reading the lines in order gives the state.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -11,6 +12,7 @@ namespace JaldaRel.Database {
     public static class FTDbProvider {
         public class ItemPair {
             public string FolderEntryID;
+            public string LeftEntryID;
             public string RightEntryID;
             public DateTime LeftLastModified;
         }
@@ -35,21 +37,21 @@ namespace JaldaRel.Database {
             }
         }
 
-        public static void SetPair(string leftFolderEntryId, string leftEntryId, string rightEntryId, DateTime leftLastModified) {
-            Append("P", leftFolderEntryId, leftEntryId, rightEntryId, leftLastModified.Ticks.ToString(CultureInfo.InvariantCulture));
+        public static void SetPair(string rightFolderEntryId, string leftEntryId, string rightEntryId, DateTime leftLastModified) {
+            Append("P", rightFolderEntryId, leftEntryId, rightEntryId, leftLastModified.Ticks.ToString(CultureInfo.InvariantCulture));
         }
 
-        public static void RemovePair(string leftEntryId) {
-            Append("D", leftEntryId);
+        public static void RemovePair(string rightFolderEntryId, string leftEntryId) {
+            Append("D", rightFolderEntryId, leftEntryId);
         }
 
         /// <summary>
-        /// The pairs of one folder of a source store, by the entry id of the source item.
+        /// The pairs of one folder of a backup store, by the entry id of the source item.
         /// </summary>
-        public static Dictionary<string, ItemPair> GetPairs(string leftFolderEntryId) {
+        public static Dictionary<string, ItemPair> GetPairs(string rightFolderEntryId) {
             lock (DbLock) {
                 Load();
-                return _pairs.Where(p => p.Value.FolderEntryID == leftFolderEntryId).ToDictionary(p => p.Key, p => p.Value);
+                return _pairs.Values.Where(p => p.FolderEntryID == rightFolderEntryId).ToDictionary(p => p.LeftEntryID);
             }
         }
 
@@ -76,10 +78,10 @@ namespace JaldaRel.Database {
                     _storeHashes[fields[1]] = fields[2];
                     break;
                 case "P":
-                    _pairs[fields[2]] = new ItemPair { FolderEntryID = fields[1], RightEntryID = fields[3], LeftLastModified = new DateTime(long.Parse(fields[4], CultureInfo.InvariantCulture)) };
+                    _pairs[fields[1] + "\t" + fields[2]] = new ItemPair { FolderEntryID = fields[1], LeftEntryID = fields[2], RightEntryID = fields[3], LeftLastModified = new DateTime(long.Parse(fields[4], CultureInfo.InvariantCulture)) };
                     break;
                 case "D":
-                    _pairs.Remove(fields[1]);
+                    _pairs.Remove(fields[1] + "\t" + fields[2]);
                     break;
             }
         }

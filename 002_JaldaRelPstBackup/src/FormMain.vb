@@ -17,7 +17,7 @@ Public Class FormMain
     Private ReadOnly _syncCommon As FTSyncCommon
     Private ReadOnly _settings As FTSettingsProvider
     Private ReadOnly _ostManager As ConnectedOstManager
-    Private _lastBackup As DateTime = DateTime.Now
+    Friend _lastBackup As DateTime = DateTime.Now
 
     Friend ReadOnly lstOstFiles As New ListViewEx With {.Dock = DockStyle.Fill}
     Friend ReadOnly drpStartConversionDaily As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList}
@@ -79,7 +79,7 @@ Public Class FormMain
         _syncCommon.MainSynchronizer.Synchronize(scheduledSync)
     End Sub
 
-    Private Sub tmrSchedule_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrSchedule.Tick
+    Friend Sub tmrSchedule_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles tmrSchedule.Tick
         If IsScheduleDue(_lastBackup, DateTime.Now, CInt(_settings(OstToPstSettings.SyncInterval.ToString).Value), CStr(_settings(OstToPstSettings.SyncStartTime.ToString).Value)) Then
             StartBackup(True)
         End If

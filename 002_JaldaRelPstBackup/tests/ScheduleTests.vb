@@ -46,3 +46,31 @@ Public Class ScheduleTests
         Assert.True(FormMain.IsScheduleDue(last, New DateTime(2026, 12, 2, 13, 0, 0), 24, "1300"))
     End Sub
 End Class
+
+Public Class ScheduledBackupTests
+    <Fact>
+    Public Sub TheTimer_StartsAScheduledBackupOnceTheIntervalHasPassed()
+        Dim folder As New TestFolder
+        Dim settings = folder.NewSettings()
+        settings(OstToPstSettings.DestinationPath.ToString).Value = IO.Path.Combine(folder.Root, "backup")
+        CType(settings(OstToPstSettings.OSTToConvert.ToString).Value, Collections.Specialized.StringCollection).Add(folder.OstPath)
+        settings(OstToPstSettings.SyncInterval.ToString).Value = 1
+        Dim syncCommon As New FTSyncCommon(BackupTests.TestProduct, settings)
+
+        Using window As New FormMain(syncCommon, settings, folder.SettingsFolder)
+            window.tmrSchedule_Tick(Nothing, EventArgs.Empty)
+            Assert.False(syncCommon.IsBusy)
+            window._lastBackup = DateTime.Now.AddHours(-1)
+            window.tmrSchedule_Tick(Nothing, EventArgs.Empty)
+            Assert.True(syncCommon.IsBusy)
+            Dim waited = Stopwatch.StartNew()
+            While syncCommon.IsBusy AndAlso waited.Elapsed.TotalSeconds < 60
+                Application.DoEvents()
+            End While
+        End Using
+
+        Assert.True(syncCommon.SyncScheduledResult)
+        Assert.Equal(FtSyncStatus.SyncComplete, syncCommon.SyncStatus)
+        Assert.True(IO.File.Exists(IO.Path.Combine(folder.Root, "backup", "Mailbox.pst")))
+    End Sub
+End Class

@@ -29,11 +29,11 @@ Namespace Synchronization
                         Dim store As FTSyncBEStore = syncBeStores(item.StoreGuid)
                         If Not String.IsNullOrEmpty(item.PairEntryID) Then store.RightStore.GetMessageFromID(item.PairEntryID).Delete()
                         Dim copy As RDOMail = store.LeftStore.GetMessageFromID(item.EntryID).CopyTo(store.RightStore.GetFolderFromID(item.FolderRightEntryID))
-                        FTDbProvider.SetPair(item.FolderLeftEntryID, item.EntryID, copy.EntryID, item.LastModified)
+                        FTDbProvider.SetPair(item.FolderRightEntryID, item.EntryID, copy.EntryID, item.LastModified)
                     ElseIf deleteDeletedItems Then
                         Dim deleted As ClassItemDelete = CType(change, ClassItemDelete)
                         syncBeStores(deleted.StoreGUID).RightStore.GetMessageFromID(deleted.PairItemEntryID).Delete()
-                        FTDbProvider.RemovePair(deleted.DeletedItemEntryID)
+                        FTDbProvider.RemovePair(deleted.PairFolderEntryID, deleted.DeletedItemEntryID)
                     End If
                 Catch ex As Exception
                     syncErrors.Add(ex.Message)

@@ -31,7 +31,7 @@ Namespace Synchronization
         ''' False when the main worker is cancelled.
         ''' </summary>
         Public Function SyncOutlookFolders(ByVal syncDirection As Short, ByVal leftFolder As RDOFolder, ByVal rightFolder As RDOFolder, ByVal syncId As Integer, ByVal leftStoreGuid As Guid, ByVal mainWorker As BackgroundWorker, ByVal mainWorkerE As DoWorkEventArgs) As Boolean
-            Dim pairs As Dictionary(Of String, FTDbProvider.ItemPair) = FTDbProvider.GetPairs(leftFolder.EntryID)
+            Dim pairs As Dictionary(Of String, FTDbProvider.ItemPair) = FTDbProvider.GetPairs(rightFolder.EntryID)
             Dim rightIds As New HashSet(Of String)
             Dim leftIds As New HashSet(Of String)
 
