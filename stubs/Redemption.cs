@@ -166,10 +166,6 @@ namespace Redemption {
             _parent = parent;
         }
 
-        public int Count {
-            get { return _parent.Element.Elements("folder").Count(); }
-        }
-
         public RDOFolder2 Add(string name) {
             var element = RDOStore.NewElement("folder", new XAttribute("name", name));
             _parent.Element.Add(element);
@@ -191,10 +187,6 @@ namespace Redemption {
 
         internal RDOItems(RDOFolder parent) {
             _parent = parent;
-        }
-
-        public int Count {
-            get { return _parent.Element.Elements("item").Count(); }
         }
 
         public IEnumerator<RDOMail> GetEnumerator() {
