@@ -45,10 +45,11 @@ namespace Microsoft.Office.Interop.Outlook {
 
     public class Explorer {
         public MAPIFolder CurrentFolder { get; set; }
-        public bool Activated { get; private set; }
 
+        /// <summary>
+        /// Nothing is drawn, so there is nothing to bring to the front.
+        /// </summary>
         public void Activate() {
-            Activated = true;
         }
     }
 
