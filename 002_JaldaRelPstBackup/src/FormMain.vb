@@ -98,7 +98,10 @@ Public Class FormMain
     ''' </summary>
     Private Sub btnOpenBackups_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnOpenBackups.Click
         Dim destination As String = CStr(_settings(OstToPstSettings.DestinationPath.ToString).Value)
-        If String.IsNullOrEmpty(destination) Then Return
+        If String.IsNullOrEmpty(destination) OrElse Not IO.Directory.Exists(destination) Then
+            lblStatus.Text = FtSyncStatus.DestinationNotAvailable.ToString()
+            Return
+        End If
         Dim searcher As New OutlookFileSearcher(".pst")
         searcher.ScanAllDirectories(destination)
         PstFileAddToOutlookManager.ConnectPst(New ArrayList(searcher.SearchFiles()))

@@ -82,10 +82,16 @@ Public Class BackupTests
     End Sub
 
     <Fact>
-    Public Sub Backup_ReportsAChosenFileThatIsMissing()
+    Public Sub Backup_ReportsAChosenFileThatIsMissing_AfterBackingUpTheOthers()
+        RunBackup()
+        ChangeStore(_folder.OstPath, Sub(store)
+                                         Item(store, "Plan").SetAttributeValue("modified", "2026-12-10T09:00:00Z")
+                                         Item(store, "Plan").SetAttributeValue("subject", "Plan B")
+                                     End Sub)
         CType(_settings(OstToPstSettings.OSTToConvert.ToString).Value, StringCollection).Add(Path.Combine(_folder.Root, "Gone.ost"))
 
         Assert.Equal(FtSyncStatus.SourceNotAvailable, RunBackup())
+        Assert.Equal({"Calendar/Review", "Inbox/Meeting notes", "Inbox/Welcome", "Projects/Plan B"}, BackupItems())
     End Sub
 
     <Fact>

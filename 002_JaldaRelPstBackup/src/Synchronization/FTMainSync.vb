@@ -129,8 +129,7 @@ Namespace Synchronization
 
                 LoadStores(_settings(OstToPstSettings.DestinationPath.ToString).Value, _worker, e, notFoundSourceFiles, createdFileNames)
                 _worker.ReportProgress(Consts.PrgBarLoadItemsBeforeSynctValue)
-                If Not String.IsNullOrEmpty(notFoundSourceFiles) Then Throw New SourceNotAvailableException(notFoundSourceFiles)
-                If syncBeRdoStores.Count = 0 Then
+                If syncBeRdoStores.Count = 0 AndAlso String.IsNullOrEmpty(notFoundSourceFiles) Then
                     e.Result = New Classes.ConvertResult(FtSyncStatus.NoFiles)
                     Return
                 End If
@@ -143,6 +142,8 @@ Namespace Synchronization
                     AppChange = New FTApplySyncChanges()
                     AppChange.ApplyChanges(_outlookFoldersSync, syncBeRdoStores, CBool(_settings(OstToPstSettings.DeleteDeletedItems.ToString).Value), _syncErrors)
                 End If
+                ' The chosen files that were found are backed up before a missing one is reported.
+                If Not String.IsNullOrEmpty(notFoundSourceFiles) Then Throw New SourceNotAvailableException(notFoundSourceFiles)
                 _worker.ReportProgress(100)
                 e.Result = New Classes.ConvertResult(FtSyncStatus.SyncComplete) With {.FileNamesList = createdFileNames}
             Catch ex As DestinationNotAvailableException
