@@ -65,9 +65,7 @@ Public Class ConnectedOstManager
     End Function
 
     Public Shared Function ChangeFileNameExtension(ByVal fileName As String, ByVal changeToType As OutlookFileType) As String
-        Dim extension As String = System.IO.Path.GetExtension(fileName)
-
-        Return fileName.Replace(extension.Trim("."c), changeToType.ToString().ToLower())
+        Return System.IO.Path.ChangeExtension(fileName, changeToType.ToString().ToLower())
 
     End Function
 
@@ -138,7 +136,7 @@ Public Class ConnectedOstManager
                 drpStartConversionDaily.SelectedItem = (customItemTime)
             End If
         Else
-            drpStartConversionTime.SelectedItem = (String.Empty)
+            drpStartConversionDaily.SelectedItem = (String.Empty)
         End If
 
         drpStartConversionTime.Items.Clear()
@@ -201,9 +199,11 @@ Public Class ConnectedOstManager
 
         Dim _pstStores As List(Of PstStore) = New List(Of PstStore)
         Dim CurrentStore As JaldaRel.StoreProvider.FTStoreAgent = New JaldaRel.StoreProvider.FTStoreAgent()
-        _pstStores = CurrentStore.GetPSTProfileStores(skipNonLocalPst)
-
-        CurrentStore.Dispose()
+        Try
+            _pstStores = CurrentStore.GetPSTProfileStores(skipNonLocalPst)
+        Finally
+            CurrentStore.Dispose()
+        End Try
         CurrentStore = Nothing
 
         Try

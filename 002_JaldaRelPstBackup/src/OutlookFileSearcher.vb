@@ -166,13 +166,16 @@ Public Class OutlookFileSearcher
         upLimit = upLimit + _lastSearchDirectoryIndex
 
         For i As Integer = _lastSearchDirectoryIndex To upLimit
-            ' Unlike the scan, this call is not guarded. A directory that became unreadable
-            ' after the scan throws out of the method, and the index is not advanced.
-            For Each myFile As String In Directory.GetFiles(_directoriesStore(i))
-                If ConnectedOstManager.GetOutlookFileType(myFile) = OutlookFileType.PST Then
-                    returnValue.Add(myFile)
-                End If
-            Next
+            ' As in the scan, a directory that cannot be read, such as one the scan kept in the
+            ' list or one that became unreadable after it, adds no files.
+            Try
+                For Each myFile As String In Directory.GetFiles(_directoriesStore(i))
+                    If ConnectedOstManager.GetOutlookFileType(myFile) = OutlookFileType.PST Then
+                        returnValue.Add(myFile)
+                    End If
+                Next
+            Catch ex As Exception
+            End Try
         Next
         'Changes _lastSearchDirectoryIndex_
         _lastSearchDirectoryIndex = upLimit + 1

@@ -42,15 +42,18 @@ Public Class PstFileAddToOutlookManager
             ' Outlook object is taken.
             session.Logon()
 
-            For Each myFullName As String In fullNames
-                session.Stores.AddPSTStore(myFullName)
-            Next
+            Try
+                For Each myFullName As String In fullNames
+                    session.Stores.AddPSTStore(myFullName)
+                Next
 
-            ' The session is logged off, its COM object is released, and a collection is
-            ' forced, so that no reference to the session stays alive before Outlook is
-            ' reached.
-            session.Logoff()
-            FTSyncCommon.ReleaseComObject(session)
+            Finally
+                ' The session is logged off and its COM object is released, also when adding
+                ' a file fails, and a collection is forced, so that no reference to the session
+                ' stays alive before Outlook is reached.
+                session.Logoff()
+                FTSyncCommon.ReleaseComObject(session)
+            End Try
             GC.Collect()
             GC.WaitForPendingFinalizers()
 

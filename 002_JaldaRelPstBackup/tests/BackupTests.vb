@@ -95,6 +95,14 @@ Public Class BackupTests
     End Sub
 
     <Fact>
+    Public Sub Backup_ThatFails_IsReportedAndNotSkippedNextTime()
+        ChangeStore(_folder.OstPath, Sub(store) Item(store, "Welcome").SetAttributeValue("modified", "unknown"))
+
+        Assert.Equal(FtSyncStatus.SyncFailed, RunBackup())
+        Assert.Equal(FtSyncStatus.SyncFailed, RunBackup())
+    End Sub
+
+    <Fact>
     Public Sub Backup_MakesAMissingDestination_OrReportsItWhenItMayNot()
         SetDestination("made")
         Assert.Equal(FtSyncStatus.SyncComplete, RunBackup())

@@ -17,7 +17,8 @@ Public Class HelperTests
     End Sub
 
     <Fact>
-    Public Sub ChangeFileNameExtension_PutsTheTypeInLowerCase()
+    Public Sub ChangeFileNameExtension_ChangesOnlyTheExtension_InLowerCase()
         Assert.Equal("Mailbox.pst", ConnectedOstManager.ChangeFileNameExtension("Mailbox.OST", OutlookFileType.Pst))
+        Assert.Equal("ost/Mailbox.pst", ConnectedOstManager.ChangeFileNameExtension("ost/Mailbox.ost", OutlookFileType.Pst))
     End Sub
 End Class

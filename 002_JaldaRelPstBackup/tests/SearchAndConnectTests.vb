@@ -40,14 +40,15 @@ Public Class SearchAndConnectTests
     End Sub
 
     <Fact>
-    Public Sub ScanAllDirectories_SkipsAFolderThatCannotBeRead()
-        MakeFile("open/inner/f.pst")
+    Public Sub ScanAndSearch_SkipAFolderThatCannotBeRead()
+        Dim found As String = MakeFile("open/inner/f.pst")
         Process.Start("ln", "-s /proc/1/map_files """ & Path.Combine(_folder.Root, "locked") & """").WaitForExit()
         Dim searcher As New OutlookFileSearcher(".pst")
 
         searcher.ScanAllDirectories(_folder.Root)
 
         Assert.Equal(4, searcher.AllDirectoriesCount)
+        Assert.Equal({found}, searcher.SearchFiles())
     End Sub
 
     <Fact>

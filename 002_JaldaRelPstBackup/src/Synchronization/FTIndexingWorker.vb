@@ -6,7 +6,7 @@ Imports Redemption
 Namespace Synchronization
     ''' <summary>
     ''' Indexes queued folder pairs on its own BackgroundWorker while the main worker keeps adding
-    ''' them. The main worker must call WaitForFinish to end the loop and to receive any disk-space
+    ''' them. The main worker must call WaitForFinish to end the loop and to receive any indexing
     ''' failure.
     ''' </summary>
     Public Class IndexingWorker
@@ -22,11 +22,11 @@ Namespace Synchronization
         Dim _m_workerCompletedIndexing As Boolean = True
 
         ''' <summary>
-        ''' Returns m_workerCompletedIndexing, which is True when no indexing run is active.
+        ''' True while an indexing run is active, that is while m_workerCompletedIndexing is False.
         ''' </summary>
         Public ReadOnly Property IsRunning As Boolean
             Get
-                Return m_workerCompletedIndexing
+                Return Not m_workerCompletedIndexing
             End Get
         End Property
 
@@ -117,6 +117,8 @@ Namespace Synchronization
                 Exit Sub
             Catch ex As Exception
                 FTLog.Error(String.Format(My.Resources.AllTexts.Errors_IndexingCriticalFailure, ex.Message))
+                RaiseEvent indexingWorkerCompleted(ex)
+                Exit Sub
             End Try
 
             FTLog.Debug("Indexing Thread: All queue items have been processed. Quiting...")
@@ -126,8 +128,8 @@ Namespace Synchronization
         Private Sub Run()
             ' The flag is cleared before RunWorkerAsync so that another AddToIndex cannot start a
             ' second run. It is restored if the start fails, so WaitForFinish does not wait
-            ' forever.
-            If m_workerCompletedIndexing AndAlso (queue.Count > 0 And Not _mainWorker.CancellationPending And Not worker.IsBusy) Then
+            ' forever. After a failed run no new run starts, so WaitForFinish still throws it.
+            If m_workerCompletedIndexing AndAlso resultException Is Nothing AndAlso (queue.Count > 0 And Not _mainWorker.CancellationPending And Not worker.IsBusy) Then
                 Try
                     m_workerCompletedIndexing = False
                     worker.RunWorkerAsync()

@@ -154,6 +154,7 @@ Namespace Synchronization
                 e.Result = New Classes.ConvertResult(FtSyncStatus.SourceNotAvailable)
             Catch ex As Exception
                 FTLog.Error(ex.Message)
+                _syncStatus = FtSyncStatus.SyncFailed
                 e.Result = New Classes.ConvertResult(FtSyncStatus.SyncFailed)
             Finally
                 CloseOutlook()
@@ -242,7 +243,8 @@ Namespace Synchronization
                         FileTimeUtils.RestoreFileTimes(rdoStore.LeftStorePath)
 
                         storeHash = FileTimeUtils.GetFileTimeHash(rdoStore.LeftStorePath)
-                        FTDbProvider.SetStoreHash(rdoStore.LeftStorePath, storeHash)
+                        ' A failed run keeps no hash, so the next run does not skip the store.
+                        If _syncStatus <> FtSyncStatus.SyncFailed Then FTDbProvider.SetStoreHash(rdoStore.LeftStorePath, storeHash)
                     Next
 
                     syncBeRdoStores.Clear()
@@ -260,9 +262,7 @@ Namespace Synchronization
         Private Sub LoadStores(ByVal rightPath As String, ByVal backgroundWorker As System.ComponentModel.BackgroundWorker, ByVal e As System.ComponentModel.DoWorkEventArgs, ByRef notFoundSourceFiles As String, ByRef createdFileNames As System.Collections.ArrayList)
             Dim profiles As System.Collections.Specialized.StringCollection, openNonCached As Boolean
             profiles = _settings(OstToPstSettings.OSTToConvert.ToString).Value
-            ' The non-cached option is read from the setting's default value, not its configured
-            ' value.
-            openNonCached = _settings(OstToPstSettings.OpenNonCachedProfiles.ToString).DefaultValue
+            openNonCached = _settings(OstToPstSettings.OpenNonCachedProfiles.ToString).Value
 
             ' Cancellation marks the run Canceled but does not stop the store loading below.
             If backgroundWorker.CancellationPending Then
@@ -301,10 +301,8 @@ Namespace Synchronization
                             Else
                                 _syncCommon.ConfigureLocalLog()
                                 _syncCommon.ConfigureServerLog()
-                                ' Log size and file count come from the settings' default values,
-                                ' not the configured values.
-                                FTLog.TruncateLogs(FTLog.LogFolder, _settings(OstToPstSettings.TruncateLogsWhenExceed.ToString).DefaultValue, _settings.Items(OstToPstSettings.TruncateLogsTo.ToString).DefaultValue)
-                                FTLog.TruncateLogs(_settings(OstToPstSettings.DestinationPath.ToString).Value, _settings(OstToPstSettings.TruncateLogsWhenExceed.ToString).DefaultValue, _settings.Items(OstToPstSettings.TruncateLogsTo.ToString).DefaultValue)
+                                FTLog.TruncateLogs(FTLog.LogFolder, _settings(OstToPstSettings.TruncateLogsWhenExceed.ToString).Value, _settings.Items(OstToPstSettings.TruncateLogsTo.ToString).Value)
+                                FTLog.TruncateLogs(_settings(OstToPstSettings.DestinationPath.ToString).Value, _settings(OstToPstSettings.TruncateLogsWhenExceed.ToString).Value, _settings.Items(OstToPstSettings.TruncateLogsTo.ToString).Value)
                                 _syncStatus = FtSyncStatus.SyncStarted
                             End If
 
@@ -313,8 +311,8 @@ Namespace Synchronization
                 Else
                     _syncCommon.ConfigureLocalLog()
                     _syncCommon.ConfigureServerLog()
-                    FTLog.TruncateLogs(FTLog.LogFolder, _settings(OstToPstSettings.TruncateLogsWhenExceed.ToString).DefaultValue, _settings.Items(OstToPstSettings.TruncateLogsTo.ToString).DefaultValue)
-                    FTLog.TruncateLogs(_settings(OstToPstSettings.DestinationPath.ToString).Value, _settings(OstToPstSettings.TruncateLogsWhenExceed.ToString).DefaultValue, _settings.Items(OstToPstSettings.TruncateLogsTo.ToString).DefaultValue)
+                    FTLog.TruncateLogs(FTLog.LogFolder, _settings(OstToPstSettings.TruncateLogsWhenExceed.ToString).Value, _settings.Items(OstToPstSettings.TruncateLogsTo.ToString).Value)
+                    FTLog.TruncateLogs(_settings(OstToPstSettings.DestinationPath.ToString).Value, _settings(OstToPstSettings.TruncateLogsWhenExceed.ToString).Value, _settings.Items(OstToPstSettings.TruncateLogsTo.ToString).Value)
                 End If
 
 
