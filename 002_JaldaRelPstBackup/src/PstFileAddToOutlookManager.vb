@@ -48,9 +48,9 @@ Public Class PstFileAddToOutlookManager
                 Next
 
             Finally
-                ' The session is logged off and its COM object is released, also when adding
-                ' a file fails, and a collection is forced, so that no reference to the session
-                ' stays alive before Outlook is reached.
+                ' The session is logged off, its COM object is released, and a collection is
+                ' forced, so that no reference to the session stays alive before Outlook is
+                ' reached.
                 session.Logoff()
                 FTSyncCommon.ReleaseComObject(session)
             End Try
