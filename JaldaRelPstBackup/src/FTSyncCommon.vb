@@ -1,10 +1,6 @@
 Imports System.IO
 Imports JaldaRel.Log, JaldaRel.Helpers, JaldaRel.SettingsProvider.Settings, JaldaRel.CustomUI
-Imports JaldaRel.PstBackup.Common
-Imports JaldaRel.PstBackup.Data.Constants
 Imports JaldaRel.PstBackup.Data.Enums
-Imports JaldaRel.PstBackup.Data.Helpers
-Imports JaldaRel.PstBackup.Data.Models
 Imports JaldaRel.PstBackup.Synchronization
 Imports JaldaRel.Licensing.Wrapper
 

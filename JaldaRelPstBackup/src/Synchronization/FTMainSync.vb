@@ -3,11 +3,9 @@ Imports JaldaRel.Helpers
 Imports JaldaRel.Log
 Imports JaldaRel.PstBackup.Data
 Imports JaldaRel.PstBackup.Data.Enums
-Imports JaldaRel.Stats
 Imports JaldaRel.SettingsProvider.Settings
 Imports JaldaRel.Utils
 Imports System.IO
-Imports JaldaRel.Database.FTMDDatabaseObjects.DatabaseModels
 Imports JaldaRel.FileSystem
 Imports JaldaRel.PstBackup.Data.CustomExceptions
 Imports JaldaRel.StoreProvider
