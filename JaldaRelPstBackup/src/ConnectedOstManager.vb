@@ -29,7 +29,7 @@ Public Class ConnectedOstManager
     End Property
 
 
-    Public _itemsForConvert As SourceFilesList
+    Private _itemsForConvert As SourceFilesList
 
     Public ReadOnly Property ItemsForConvert() As SourceFilesList
         Get
@@ -197,14 +197,14 @@ Public Class ConnectedOstManager
 
     Public Function GetConnectedOstFilesStoreList(ByVal destinationPath As String, ByVal skipNonLocalPst As Boolean) As List(Of PstStore)
 
-        Dim _pstStores As List(Of PstStore) = New List(Of PstStore)
-        Dim CurrentStore As JaldaRel.StoreProvider.FTStoreAgent = New JaldaRel.StoreProvider.FTStoreAgent()
+        Dim pstStores As List(Of PstStore) = New List(Of PstStore)
+        Dim storeAgent As JaldaRel.StoreProvider.FTStoreAgent = New JaldaRel.StoreProvider.FTStoreAgent()
         Try
-            _pstStores = CurrentStore.GetPSTProfileStores(skipNonLocalPst)
+            pstStores = storeAgent.GetPSTProfileStores(skipNonLocalPst)
         Finally
-            CurrentStore.Dispose()
+            storeAgent.Dispose()
         End Try
-        CurrentStore = Nothing
+        storeAgent = Nothing
 
         Try
             ' After the store agent is disposed, a full collection and pending finalizers are
@@ -217,7 +217,7 @@ Public Class ConnectedOstManager
         Catch
         End Try
 
-        Return _pstStores
+        Return pstStores
 
     End Function
 
@@ -315,7 +315,7 @@ Public Class ConnectedOstManager
                                  ByRef setSyncInterval As Boolean) As Boolean
 
         Try
-            Dim minutssConversionInterval As Integer
+            Dim conversionIntervalHours As Integer
             Dim scheduleChanged As Boolean
 
             Dim dailyTime As String = String.Empty
@@ -325,15 +325,15 @@ Public Class ConnectedOstManager
                 Select Case drpStartConversionTime.SelectedIndex
 
                     Case 0
-                        minutssConversionInterval = 0
+                        conversionIntervalHours = 0
                     Case 1
-                        minutssConversionInterval = 1
+                        conversionIntervalHours = 1
                     Case 2
-                        minutssConversionInterval = 4
+                        conversionIntervalHours = 4
                     Case 3
-                        minutssConversionInterval = 12
+                        conversionIntervalHours = 12
                     Case 4
-                        minutssConversionInterval = 24
+                        conversionIntervalHours = 24
 
                         ' A daily start time only applies to intervals of whole days (24, 72,
                         ' or a custom multiple of 24).
@@ -355,7 +355,7 @@ Public Class ConnectedOstManager
                         End Try
 
                     Case 5
-                        minutssConversionInterval = 72
+                        conversionIntervalHours = 72
 
                         Try
                             If drpStartConversionDaily.SelectedItem IsNot Nothing Then
@@ -377,10 +377,10 @@ Public Class ConnectedOstManager
                     Case Else ' Hours index defined in Tag
                         Try
                             If drpStartConversionTime.Tag IsNot Nothing Then
-                                minutssConversionInterval = CInt(drpStartConversionTime.Tag)
+                                conversionIntervalHours = CInt(drpStartConversionTime.Tag)
 
                                 ' check if value is in days... - and define daily schedule time
-                                If minutssConversionInterval Mod 24 = 0 Then
+                                If conversionIntervalHours Mod 24 = 0 Then
                                     If drpStartConversionDaily.SelectedItem IsNot Nothing Then
                                         daylyStringTime = drpStartConversionDaily.SelectedItem.ToString()
                                     Else
@@ -492,8 +492,8 @@ Public Class ConnectedOstManager
 
             ' The interval is also written when it still holds the default, so the default
             ' becomes a stored user value.
-            If setSyncInterval AndAlso (Not (currentSyncInterval = minutssConversionInterval) Or settings(OstToPstSettings.SyncInterval.ToString()).IsDefault) Then
-                settings(OstToPstSettings.SyncInterval.ToString()).Value = minutssConversionInterval
+            If setSyncInterval AndAlso (Not (currentSyncInterval = conversionIntervalHours) Or settings(OstToPstSettings.SyncInterval.ToString()).IsDefault) Then
+                settings(OstToPstSettings.SyncInterval.ToString()).Value = conversionIntervalHours
                 scheduleChanged = True
             End If
 

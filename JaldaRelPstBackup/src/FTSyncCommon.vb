@@ -105,9 +105,9 @@ Public Class FTSyncCommon
     Public Shared Function CalculateProgressBarValue(allItems As Long, processedItems As Long, startPosition As Integer, endPosition As Integer, ByRef lastPrgValue As Integer) As Boolean
         Try
             If processedItems <= allItems Then
-                Dim tmpSingle As Integer = CInt((endPosition - startPosition) * processedItems / allItems)
-                If lastPrgValue < startPosition + tmpSingle Then
-                    lastPrgValue = startPosition + tmpSingle
+                Dim progressOffset As Integer = CInt((endPosition - startPosition) * processedItems / allItems)
+                If lastPrgValue < startPosition + progressOffset Then
+                    lastPrgValue = startPosition + progressOffset
                     Return True
                 End If
             End If

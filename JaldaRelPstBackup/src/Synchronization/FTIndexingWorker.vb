@@ -19,14 +19,14 @@ Namespace Synchronization
         Dim _mainWorker As BackgroundWorker
         Dim _mainWorkerE As DoWorkEventArgs
         Dim _FinishedAdding As Boolean
-        Dim _m_workerCompletedIndexing As Boolean = True
+        Dim _workerCompletedIndexing As Boolean = True
 
         ''' <summary>
-        ''' True while an indexing run is active, that is while m_workerCompletedIndexing is False.
+        ''' True while an indexing run is active, that is while WorkerCompletedIndexing is False.
         ''' </summary>
         Public ReadOnly Property IsRunning As Boolean
             Get
-                Return Not m_workerCompletedIndexing
+                Return Not WorkerCompletedIndexing
             End Get
         End Property
 
@@ -39,12 +39,12 @@ Namespace Synchronization
             End Set
         End Property
 
-        Private Property m_workerCompletedIndexing As Boolean
+        Private Property WorkerCompletedIndexing As Boolean
             Get
-                Return _m_workerCompletedIndexing
+                Return _workerCompletedIndexing
             End Get
             Set(Value As Boolean)
-                _m_workerCompletedIndexing = Value
+                _workerCompletedIndexing = Value
             End Set
         End Property
 
@@ -83,7 +83,7 @@ Namespace Synchronization
                         If queue.Count > 0 Then
                             Try
                                 nextItem = queue.Dequeue
-                                FTLog.Debug("Indexing Thread: Folder Pair Dequeued (" & CType(nextItem.Value._leftFolder, Redemption.RDOFolder2).FolderPath & ", " & CType(nextItem.Value._rightFolder, Redemption.RDOFolder2).FolderPath & ") Items in Queue = " & queue.Count.ToString)
+                                FTLog.Debug("Indexing Thread: Folder Pair Dequeued (" & CType(nextItem.Value.LeftFolder, Redemption.RDOFolder2).FolderPath & ", " & CType(nextItem.Value.RightFolder, Redemption.RDOFolder2).FolderPath & ") Items in Queue = " & queue.Count.ToString)
                             Catch
                             End Try
                         End If
@@ -91,12 +91,12 @@ Namespace Synchronization
 
                     If nextItem.HasValue Then
                         Try
-                            FTLog.Debug("Indexing Thread: Starting Indexng for folder Pair (" & CType(nextItem.Value._leftFolder, Redemption.RDOFolder2).FolderPath & ", " & CType(nextItem.Value._rightFolder, Redemption.RDOFolder2).FolderPath & ") Items in Queue = " & queue.Count.ToString)
+                            FTLog.Debug("Indexing Thread: Starting Indexng for folder Pair (" & CType(nextItem.Value.LeftFolder, Redemption.RDOFolder2).FolderPath & ", " & CType(nextItem.Value.RightFolder, Redemption.RDOFolder2).FolderPath & ") Items in Queue = " & queue.Count.ToString)
                         Catch
                         End Try
                         ' A False result from SyncOutlookFolders stops the whole queue. The pairs
                         ' still waiting are not indexed.
-                        If Not _outlookFoldersSync.SyncOutlookFolders(nextItem.Value.SyncDirection, nextItem.Value._leftFolder, nextItem.Value._rightFolder, nextItem.Value._syncId, nextItem.Value.LeftStoreGuid, _mainWorker, _mainWorkerE) Then
+                        If Not _outlookFoldersSync.SyncOutlookFolders(nextItem.Value.SyncDirection, nextItem.Value.LeftFolder, nextItem.Value.RightFolder, nextItem.Value.SyncId, nextItem.Value.LeftStoreGuid, _mainWorker, _mainWorkerE) Then
                             e.Cancel = True
                             Exit While
                         End If
@@ -129,12 +129,12 @@ Namespace Synchronization
             ' The flag is cleared before RunWorkerAsync so that another AddToIndex cannot start a
             ' second run. It is restored if the start fails, so WaitForFinish does not wait
             ' forever. After a failed run no new run starts, so WaitForFinish still throws it.
-            If m_workerCompletedIndexing AndAlso resultException Is Nothing AndAlso (queue.Count > 0 And Not _mainWorker.CancellationPending And Not worker.IsBusy) Then
+            If WorkerCompletedIndexing AndAlso resultException Is Nothing AndAlso (queue.Count > 0 And Not _mainWorker.CancellationPending And Not worker.IsBusy) Then
                 Try
-                    m_workerCompletedIndexing = False
+                    WorkerCompletedIndexing = False
                     worker.RunWorkerAsync()
                 Catch ex As Exception
-                    m_workerCompletedIndexing = True
+                    WorkerCompletedIndexing = True
                 End Try
             End If
         End Sub
@@ -146,7 +146,7 @@ Namespace Synchronization
         Public Sub WaitForFinish()
             Me.FinishedAdding = True
             FTLog.Debug("Indexing Thread: Main synchronization thread informed that it's waiting for indexing to complete.")
-            While Not m_workerCompletedIndexing
+            While Not WorkerCompletedIndexing
                 Threading.Thread.Sleep(500)
             End While
             FTLog.Debug("Indexing Thread: Indexing has been complete. Returning to Main synchronization thread.")
@@ -159,12 +159,12 @@ Namespace Synchronization
         ''' Also sets the flag when DoWork ends without raising indexingWorkerCompleted.
         ''' </summary>
         Private Sub worker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles worker.RunWorkerCompleted
-            m_workerCompletedIndexing = True
+            WorkerCompletedIndexing = True
         End Sub
 
         Private Sub worker_indexingWorkerCompleted(result As Exception)
             resultException = result
-            m_workerCompletedIndexing = True
+            WorkerCompletedIndexing = True
         End Sub
     End Class
 
@@ -175,15 +175,15 @@ Namespace Synchronization
     ''' </summary>
     Public Structure IndexingItem
         Public ReadOnly SyncDirection As Short
-        Public ReadOnly _leftFolder As RDOFolder
-        Public ReadOnly _rightFolder As RDOFolder
-        Public ReadOnly _syncId As Integer
+        Public ReadOnly LeftFolder As RDOFolder
+        Public ReadOnly RightFolder As RDOFolder
+        Public ReadOnly SyncId As Integer
         Public ReadOnly LeftStoreGuid As Guid
         Public Sub New(syncDirection as Short, ByRef LeftFolder As RDOFolder, ByRef RightFolder As RDOFolder, ByVal syncID As Integer, ByVal LeftStoreGUID As System.Guid)
             Me.SyncDirection = syncDirection
-            Me._leftFolder = LeftFolder
-            Me._rightFolder = RightFolder
-            Me._syncId = syncID
+            Me.LeftFolder = LeftFolder
+            Me.RightFolder = RightFolder
+            Me.SyncId = syncID
             Me.LeftStoreGuid = LeftStoreGUID
         End Sub
 
