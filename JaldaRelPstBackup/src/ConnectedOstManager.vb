@@ -121,9 +121,9 @@ Public Class ConnectedOstManager
             If myTime.Minute = 0 Then  ' check if time in list
 
                 For Each time1 As Object In drpStartConversionDaily.Items
-                    Dim daylyTime As DateTime
-                    If DateTime.TryParse(time1.ToString(), daylyTime) Then
-                        If daylyTime.ToString(timeFormat) = myTime.ToString(timeFormat) Then
+                    Dim dailyTime As DateTime
+                    If DateTime.TryParse(time1.ToString(), dailyTime) Then
+                        If dailyTime.ToString(timeFormat) = myTime.ToString(timeFormat) Then
                             drpStartConversionDaily.SelectedItem = time1
                             Exit For
                         End If
@@ -222,12 +222,12 @@ Public Class ConnectedOstManager
     End Function
 
     ''' <summary>
-    ''' Loads the folder filters from settingsForder and returns one list item per .ost store,
+    ''' Loads the folder filters from settingsFolder and returns one list item per .ost store,
     ''' with a checkbox, a path text and a filter button.
     ''' </summary>
-    Public Function GetFoldersList(ByVal pstStores As List(Of PstStore), ByVal settingsForder As String, ByVal foldersListIn As String, ByVal dots1 As Bitmap) As List(Of ListViewItemEx)
+    Public Function GetFoldersList(ByVal pstStores As List(Of PstStore), ByVal settingsFolder As String, ByVal foldersListIn As String, ByVal dots1 As Bitmap) As List(Of ListViewItemEx)
 
-        _filterManager = New FolderFilterManager(settingsForder)
+        _filterManager = New FolderFilterManager(settingsFolder)
         '' LOADING FILTERS - for skip specific folders from processing
 
         If Me._listViewItems Is Nothing Then
@@ -319,7 +319,7 @@ Public Class ConnectedOstManager
             Dim scheduleChanged As Boolean
 
             Dim dailyTime As String = String.Empty
-            Dim daylyStringTime As String
+            Dim dailyStringTime As String
 
             If drpStartConversionTime IsNot Nothing Then
                 Select Case drpStartConversionTime.SelectedIndex
@@ -339,13 +339,13 @@ Public Class ConnectedOstManager
                         ' or a custom multiple of 24).
                         Try
                             If drpStartConversionDaily.SelectedItem IsNot Nothing Then
-                                daylyStringTime = drpStartConversionDaily.SelectedItem.ToString()
+                                dailyStringTime = drpStartConversionDaily.SelectedItem.ToString()
                             Else
-                                daylyStringTime = String.Empty
+                                dailyStringTime = String.Empty
                             End If
 
-                            If Not String.IsNullOrEmpty(daylyStringTime) Then
-                                dailyTime = SystemTime.ToMilitaryStringTime(daylyStringTime)
+                            If Not String.IsNullOrEmpty(dailyStringTime) Then
+                                dailyTime = SystemTime.ToMilitaryStringTime(dailyStringTime)
                             Else : dailyTime = String.Empty
 
                             End If
@@ -359,13 +359,13 @@ Public Class ConnectedOstManager
 
                         Try
                             If drpStartConversionDaily.SelectedItem IsNot Nothing Then
-                                daylyStringTime = drpStartConversionDaily.SelectedItem.ToString()
+                                dailyStringTime = drpStartConversionDaily.SelectedItem.ToString()
                             Else
-                                daylyStringTime = String.Empty
+                                dailyStringTime = String.Empty
                             End If
 
-                            If Not String.IsNullOrEmpty(daylyStringTime) Then
-                                dailyTime = SystemTime.ToMilitaryStringTime(daylyStringTime)
+                            If Not String.IsNullOrEmpty(dailyStringTime) Then
+                                dailyTime = SystemTime.ToMilitaryStringTime(dailyStringTime)
                             Else : dailyTime = String.Empty
 
                             End If
@@ -382,13 +382,13 @@ Public Class ConnectedOstManager
                                 ' check if value is in days... - and define daily schedule time
                                 If conversionIntervalHours Mod 24 = 0 Then
                                     If drpStartConversionDaily.SelectedItem IsNot Nothing Then
-                                        daylyStringTime = drpStartConversionDaily.SelectedItem.ToString()
+                                        dailyStringTime = drpStartConversionDaily.SelectedItem.ToString()
                                     Else
-                                        daylyStringTime = String.Empty
+                                        dailyStringTime = String.Empty
                                     End If
 
-                                    If Not String.IsNullOrEmpty(daylyStringTime) Then
-                                        dailyTime = SystemTime.ToMilitaryStringTime(daylyStringTime)
+                                    If Not String.IsNullOrEmpty(dailyStringTime) Then
+                                        dailyTime = SystemTime.ToMilitaryStringTime(dailyStringTime)
                                     Else : dailyTime = String.Empty
                                     End If
                                 End If
@@ -498,10 +498,10 @@ Public Class ConnectedOstManager
             End If
 
 
-            Dim currentDaylyTime As String = CType(settings(OstToPstSettings.SyncStartTime.ToString()).Value, String)
+            Dim currentDailyTime As String = CType(settings(OstToPstSettings.SyncStartTime.ToString()).Value, String)
             ' A changed daily time is marked non-default; otherwise a default daily time is
             ' reset to empty.
-            If setSyncInterval AndAlso Not currentDaylyTime.Equals(dailyTime) Then
+            If setSyncInterval AndAlso Not currentDailyTime.Equals(dailyTime) Then
                 settings(OstToPstSettings.SyncStartTime.ToString()).Value = dailyTime
                 settings(OstToPstSettings.SyncStartTime.ToString()).IsDefault = False
                 scheduleChanged = True

@@ -26,9 +26,9 @@ Public Class PstFileAddToOutlookManager
     ''' Adds PST files to Outlook and optionally expands their folders
     ''' </summary>
     ''' <param name="fullNames">Entire path name for the PST file to be added to the Outlook</param>
-    ''' <param name="expandConectedFile"></param>
+    ''' <param name="expandConnectedFile"></param>
     ''' <remarks></remarks>
-    Public Shared Sub ConnectPst(ByVal fullNames As ArrayList, ByVal expandConectedFile As Boolean)
+    Public Shared Sub ConnectPst(ByVal fullNames As ArrayList, ByVal expandConnectedFile As Boolean)
 
         Try
             Dim app As Microsoft.Office.Interop.Outlook.Application
@@ -74,7 +74,7 @@ Public Class PstFileAddToOutlookManager
                 expl = inboxFolder.GetExplorer()
             End If
 
-            If expandConectedFile Then
+            If expandConnectedFile Then
                 ExpandAllFolders(app, ns)
             End If
 

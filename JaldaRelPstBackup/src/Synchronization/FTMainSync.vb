@@ -70,7 +70,7 @@ Namespace Synchronization
         Private Function CreateDirs() As Boolean
             If CBool(_settings(OstToPstSettings.CreateDestinationPath.ToString).Value) Then
 
-                Dim dirHepperError As FileSystem.PathHelper.PathErrors
+                Dim dirHelperError As FileSystem.PathHelper.PathErrors
 
                 Try
 
@@ -86,7 +86,7 @@ Namespace Synchronization
                 End Try
 
 
-                If PathHelper.DirectoryExists(_settings(OstToPstSettings.DestinationPath.ToString).Value, dirHepperError) Then
+                If PathHelper.DirectoryExists(_settings(OstToPstSettings.DestinationPath.ToString).Value, dirHelperError) Then
                     Return True
                 Else
                     Return False
@@ -286,14 +286,14 @@ Namespace Synchronization
 
                 'path validation block --START--
                 'validate destination folder
-                Dim dirHepperError As FileSystem.PathHelper.PathErrors
-                If Not PathHelper.DirectoryExists(_settings(OstToPstSettings.DestinationPath.ToString).Value, dirHepperError) Then
+                Dim dirHelperError As FileSystem.PathHelper.PathErrors
+                If Not PathHelper.DirectoryExists(_settings(OstToPstSettings.DestinationPath.ToString).Value, dirHelperError) Then
                     ' Any nonzero PathErrors value counts as an error here.
-                    If dirHepperError Then
+                    If dirHelperError Then
                         _syncStatus = FtSyncStatus.SyncFailed
                         ' The folder is only created when the error is neither CreateSubfolders
                         ' nor FolderNotSet; otherwise the status stays Failed.
-                        If Not (dirHepperError = FileSystem.PathHelper.PathErrors.CreateSubfolders) And Not (dirHepperError = FileSystem.PathHelper.PathErrors.FolderNotSet) Then
+                        If Not (dirHelperError = FileSystem.PathHelper.PathErrors.CreateSubfolders) And Not (dirHelperError = FileSystem.PathHelper.PathErrors.FolderNotSet) Then
                             If Not CreateDirs() Then
                                 _syncStatus = FtSyncStatus.SyncFailed
                             Else
