@@ -60,16 +60,16 @@ Public Class PstFileAddToOutlookManager
             ' A running Outlook is attached to rather than starting a second one. Otherwise a
             ' new instance is created and an explorer is opened on the default inbox, so there
             ' is a window to activate.
-            If Process.GetProcessesByName("Outlook").Length > 0 Then
+            If Process.GetProcessesByName(Data.Consts.OutlookProcessName).Length > 0 Then
 
-                app = Marshal.GetActiveObject("Outlook.Application")
-                ns = app.GetNamespace("MAPI")
+                app = Marshal.GetActiveObject(Data.Consts.OutlookObjectName)
+                ns = app.GetNamespace(Data.Consts.OutlookObjectNameSpace)
                 expl = app.ActiveExplorer
 
             Else
                 'Outlook is not running so load it
                 app = New Microsoft.Office.Interop.Outlook.Application
-                ns = app.GetNamespace("MAPI")
+                ns = app.GetNamespace(Data.Consts.OutlookObjectNameSpace)
                 inboxFolder = ns.GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderInbox)
                 expl = inboxFolder.GetExplorer()
             End If

@@ -270,7 +270,7 @@ Namespace Synchronization
 
             ' Loading runs even when cancellation is pending, and the result replaces the whole
             ' store dictionary that CloseOutlook later releases.
-            syncBeRdoStores = CType(_storeHelper, FTStoreAgent).GetBEProfileStores(rightPath, openNonCached, profiles, False, _settings(OstToPstSettings.DeleteSharedProfiles.ToString).Value, notFoundSourceFiles, createdFileNames)
+            syncBeRdoStores = _storeHelper.GetBEProfileStores(rightPath, openNonCached, profiles, False, _settings(OstToPstSettings.DeleteSharedProfiles.ToString).Value, notFoundSourceFiles, createdFileNames)
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
