@@ -170,7 +170,7 @@ Public Class FTSyncCommon
     End Function
 
     ''' <summary>
-    ''' Stops counting at the limit taken from the ErrLimit setting's DefaultValue, so the
+    ''' Stops counting at the limit taken from the FailuresLimit setting's DefaultValue, so the
     ''' counter never goes past it. errorText is not used here.
     ''' </summary>
     Public Sub IncreaseErrorCounter(ByRef errorCounter As Integer, errorText As String)
@@ -259,7 +259,7 @@ Public Class FTSyncCommon
     End Sub
 
     ''' <summary>
-    ''' ActivationError is shared, so once it holds Enabled_Trial or Disabled_InvalidCode, every
+    ''' ActivationError is shared, so once it holds TrialEnabled or WrongActivationCode, every
     ''' later call on any instance returns without logging.
     ''' </summary>
     Public Sub SetActivationError(message As String)

@@ -292,7 +292,7 @@ Namespace Synchronization
                     If dirHelperError Then
                         _syncStatus = FtSyncStatus.SyncFailed
                         ' The folder is only created when the error is neither CreateSubfolders
-                        ' nor FolderNotSet; otherwise the status stays Failed.
+                        ' nor FolderNotSet; otherwise the status stays SyncFailed.
                         If Not (dirHelperError = FileSystem.PathHelper.PathErrors.CreateSubfolders) And Not (dirHelperError = FileSystem.PathHelper.PathErrors.FolderNotSet) Then
                             If Not CreateDirs() Then
                                 _syncStatus = FtSyncStatus.SyncFailed
@@ -314,7 +314,7 @@ Namespace Synchronization
                 End If
 
 
-                ' Only InProgress lets setup continue; any other status, including the initial 0,
+                ' Only SyncStarted lets setup continue; any other status, including the initial 0,
                 ' raises DestinationNotAvailableException.
                 If _syncStatus <> FtSyncStatus.SyncStarted Then
                     Throw New DestinationNotAvailableException(String.Format(My.Resources.AllTexts.Errors_DestFldNotAvail, _settings(OstToPstSettings.DestinationPath.ToString).Value))
