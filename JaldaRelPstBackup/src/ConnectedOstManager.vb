@@ -133,19 +133,19 @@ Public Class ConnectedOstManager
             Else ' time not found... then add it as custom item
                 Dim customItemTime As String = My.Resources.AllTexts.Schedule_CustomItem + " " + myTime.ToString(timeFormat)
                 drpStartConversionDaily.Items.Add(customItemTime)
-                drpStartConversionDaily.SelectedItem = (customItemTime)
+                drpStartConversionDaily.SelectedItem = customItemTime
             End If
         Else
-            drpStartConversionDaily.SelectedItem = (String.Empty)
+            drpStartConversionDaily.SelectedItem = String.Empty
         End If
 
         drpStartConversionTime.Items.Clear()
-        drpStartConversionTime.Items.Add((My.Resources.AllTexts.Schedule_SyncIntervalManual))
-        drpStartConversionTime.Items.Add((My.Resources.AllTexts.Schedule_SyncIntervalHour))
-        drpStartConversionTime.Items.Add((String.Format(My.Resources.AllTexts.Schedule_SyncIntervalHours, 4.ToString())))
-        drpStartConversionTime.Items.Add((String.Format(My.Resources.AllTexts.Schedule_SyncIntervalHours, 12.ToString())))
-        drpStartConversionTime.Items.Add((My.Resources.AllTexts.Schedule_SyncIntervalDay))
-        drpStartConversionTime.Items.Add((String.Format(My.Resources.AllTexts.Schedule_SyncIntervalDays, 3.ToString())))
+        drpStartConversionTime.Items.Add(My.Resources.AllTexts.Schedule_SyncIntervalManual)
+        drpStartConversionTime.Items.Add(My.Resources.AllTexts.Schedule_SyncIntervalHour)
+        drpStartConversionTime.Items.Add(String.Format(My.Resources.AllTexts.Schedule_SyncIntervalHours, 4.ToString()))
+        drpStartConversionTime.Items.Add(String.Format(My.Resources.AllTexts.Schedule_SyncIntervalHours, 12.ToString()))
+        drpStartConversionTime.Items.Add(My.Resources.AllTexts.Schedule_SyncIntervalDay)
+        drpStartConversionTime.Items.Add(String.Format(My.Resources.AllTexts.Schedule_SyncIntervalDays, 3.ToString()))
 
         ' CInt throws here if the stored interval is not numeric, and this line is outside any
         ' Try.
@@ -169,20 +169,20 @@ Public Class ConnectedOstManager
                     ' A value that is not a whole number of days is shown in hours, otherwise
                     ' in days, e.g. 36 shows as 36 hours and 48 as 2 days.
                     If CInt(settings(OstToPstSettings.SyncInterval.ToString()).Value) Mod 24 > 0 Then
-                        drpStartConversionTime.Items.Add((My.Resources.AllTexts.Schedule_CustomItem + " " + (String.Format(My.Resources.AllTexts.Schedule_SyncIntervalHours, CInt(settings(OstToPstSettings.SyncInterval.ToString()).Value).ToString()))))
+                        drpStartConversionTime.Items.Add(My.Resources.AllTexts.Schedule_CustomItem + " " + String.Format(My.Resources.AllTexts.Schedule_SyncIntervalHours, CInt(settings(OstToPstSettings.SyncInterval.ToString()).Value).ToString()))
                     Else
                         Dim daysNo As Integer = CInt(settings(OstToPstSettings.SyncInterval.ToString()).Value) \ 24
                         ' multiply of days
                         If daysNo = 1 Then
-                            drpStartConversionTime.Items.Add((My.Resources.AllTexts.Schedule_CustomItem + " " + (My.Resources.AllTexts.Schedule_SyncIntervalDay)))
+                            drpStartConversionTime.Items.Add(My.Resources.AllTexts.Schedule_CustomItem + " " + My.Resources.AllTexts.Schedule_SyncIntervalDay)
                         Else
-                            drpStartConversionTime.Items.Add((My.Resources.AllTexts.Schedule_CustomItem + " " + (String.Format(My.Resources.AllTexts.Schedule_SyncIntervalDays, daysNo.ToString()))))
+                            drpStartConversionTime.Items.Add(My.Resources.AllTexts.Schedule_CustomItem + " " + String.Format(My.Resources.AllTexts.Schedule_SyncIntervalDays, daysNo.ToString()))
 
                         End If
 
                     End If
                     ' set custom value index
-                    drpStartConversionTime.Tag = ((settings(OstToPstSettings.SyncInterval.ToString())).Value)
+                    drpStartConversionTime.Tag = settings(OstToPstSettings.SyncInterval.ToString()).Value
                     ' Index 6 is the custom item appended just above, because the six fixed
                     ' entries always come first; Tag keeps the raw hour count so SaveSettings
                     ' can write it back unchanged.
@@ -488,7 +488,7 @@ Public Class ConnectedOstManager
                 FTLog.Error(My.Resources.AllTexts.Errors_Opt3)
             End Try
 
-            Dim currentSyncInterval As Integer = (CInt(settings(OstToPstSettings.SyncInterval.ToString()).Value))
+            Dim currentSyncInterval As Integer = CInt(settings(OstToPstSettings.SyncInterval.ToString()).Value)
 
             ' The interval is also written when it still holds the default, so the default
             ' becomes a stored user value.
